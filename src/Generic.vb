@@ -243,7 +243,7 @@ Public Class Generic
             ' The trailing backslash must stay, because every caller appends file or folder names
             ' directly. For example, "C:\App\Garbetro.exe" gives "C:\App\".
             Dim path As String = [Assembly].GetExecutingAssembly.Location.ToString
-            path = path.Substring(0, path.LastIndexOf("\")) & "\"
+            path = path.Substring(0, path.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar})) & "\"
             Return path
         Catch ex As Exception
             Throw ex

@@ -634,6 +634,7 @@ Public Class frmCompensi
         s &= " and DIPENDENTI.id_Dipendente = " & tDipendenti.Rows(0)("ID_Dipendente")
         s += " order by Riga "
 
+        vIDDipendente = tDipendenti.Rows(0)("ID_Dipendente")
         objCompensi = New DataTable
         ManageDB.Query_Select(s, rifCodAzienda, objCompensi)
 
@@ -642,13 +643,15 @@ Public Class frmCompensi
         ' A null ID_Compenso is the LEFT JOIN row of a worker with no payments, so a blank payment
         ' is prepared instead.
         If objCompensi.Rows(0).IsNull("ID_Compenso") Then
+          vIDCompenso = 0
           bNewCompenso = True
           iRiga = 0
           lblRiga.Text = "Compenso " & 1
           NuovoCompenso()
         Else
+          vIDCompenso = objCompensi.Rows(0)("ID_Compenso")
           bNewCompenso = False
-          FindCompenso(objCompensi.Rows(0)("ID_Compenso"))
+          FindCompenso(vIDCompenso)
         End If
       End If
     Catch ex As Exception

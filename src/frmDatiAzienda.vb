@@ -346,12 +346,13 @@ Public Class frmDatiAzienda
                     ' ------------- ElencoAziende
                     Dim sSQL_elencoAziende As String
 
-                    sSQL_elencoAziende = "INSERT INTO AZIENDE (CodAzienda, RagioneSociale, UltimoMese, UltimoAnno)"
+                    sSQL_elencoAziende = "INSERT INTO AZIENDE (CodAzienda, RagioneSociale, UltimoMese, UltimoAnno, tipoRAI)"
                     sSQL_elencoAziende = sSQL_elencoAziende & " VALUES ("
                     sSQL_elencoAziende = sSQL_elencoAziende & "'" & Replace(txtPosENPAPI_1.Text, "'", "''") & "'"
                     sSQL_elencoAziende = sSQL_elencoAziende & " ,'" & Apice(txtRagSoc1.Text) & "'"
                     sSQL_elencoAziende = sSQL_elencoAziende & " ,'" & txtMese.Text.PadLeft(2, "0") & "'"
                     sSQL_elencoAziende = sSQL_elencoAziende & " ,'" & txtAnno.Text & "'"
+                    sSQL_elencoAziende = sSQL_elencoAziende & " ,'" & rifTipoRAI & "'"
                     sSQL_elencoAziende = sSQL_elencoAziende & ")"
 
                     ' An empty code targets the shared employer list, the same one queried in

@@ -86,11 +86,11 @@ Public Class frmElencoAziende
                         ManageDB.Query_Execute(strSQL1, "", True)
 
                     Catch Ex As Exception
-                        strSQL1 = CreaStringaUpdate("", "", "", tbl.Rows(i)("CodAzienda"), "")
+                        strSQL1 = CreaStringaUpdate("", "", rifTipoRAI, tbl.Rows(i)("CodAzienda"), "")
                         ManageDB.Query_Execute(strSQL1, "", True)
                     End Try
                 Else
-                    strSQL1 = CreaStringaUpdate("", "", "", tbl.Rows(i)("CodAzienda"), "")
+                    strSQL1 = CreaStringaUpdate("", "", rifTipoRAI, tbl.Rows(i)("CodAzienda"), "")
                     ManageDB.Query_Execute(strSQL1, "", True)
                 End If
 
@@ -298,15 +298,15 @@ Public Class frmElencoAziende
             'verifica coerenza db selezionato
             'dbGarbetro + CodAzienda + tipoRAI + .mdb
 
-            DB = objOpenFile.FileName.Substring(objOpenFile.FileName.LastIndexOf("\") + 1)
-            ' The name must be exactly 15 characters: "dbGarbetro" (6) plus a 4-character company code
+            DB = objOpenFile.FileName.Substring(objOpenFile.FileName.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar}) + 1)
+            ' The name must be exactly 19 characters: "dbGarbetro" (10) plus a 4-character company code
             ' plus a 1-character tipoRAI plus ".mdb" (4). Any other length is rejected before the
             ' substrings below are taken.
-            If Len(DB) <> 15 Then
+            If Len(DB) <> 19 Then
                 MessageBox.Show("Nome db errato.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
-            If LCase(Strings.Left(DB, 6)) <> "dbdarc" Then
+            If LCase(Strings.Left(DB, 10)) <> "dbgarbetro" Then
                 MessageBox.Show("Nome db errato.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
@@ -314,10 +314,10 @@ Public Class frmElencoAziende
             Dim tbl As New DataTable
             Dim CodAz As String, strSQL As String
 
-            ' Characters 6 to 9 are the company code and character 10 is tipoRAI, so
+            ' Characters 10 to 13 are the company code and character 14 is tipoRAI, so
             ' "dbGarbetro0001A.mdb" gives code "0001" and tipoRAI "A".
-            CodAz = DB.Substring(6, 4)
-            rifTipoRAI = DB.Substring(10, 1)
+            CodAz = DB.Substring(10, 4)
+            rifTipoRAI = DB.Substring(14, 1)
 
             tbl = New DataTable
             strSQL = "select * from aziende where codazienda='" & Replace(CodAz, "'", "''") & "'"
@@ -359,12 +359,13 @@ Public Class frmElencoAziende
             End If
 
             If nuovoDB Then 'nuovo db
-                strSQL = "INSERT INTO AZIENDE (CodAzienda, RagioneSociale, UltimoMese, UltimoAnno) "
+                strSQL = "INSERT INTO AZIENDE (CodAzienda, RagioneSociale, UltimoMese, UltimoAnno, tipoRAI) "
                 strSQL &= " VALUES ("
                 strSQL &= "'" & Replace(CodAz, "'", "''") & "'"
                 strSQL &= ", '" & tbl.Rows(0)("Ragione_sociale1").ToString.Replace("'", "''") & "'"
                 strSQL &= ", '" & tbl.Rows(0)("UltimoMese").ToString.PadLeft(2, "0") & "'"
                 strSQL &= ", '" & tbl.Rows(0)("UltimoAnno") & "'"
+                strSQL &= ", '" & rifTipoRAI & "'"
                 strSQL &= ")"
 
                 ManageDB.Query_Execute(strSQL, "", True)

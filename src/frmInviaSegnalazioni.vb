@@ -195,8 +195,8 @@ Public Class frmInviaSegnalazioni
             ' 1 = tutto ok
             '-1 = qualcosa e' andato in errore
 
-            Dim Host As String = "smtp.helpdesk.example"
-            Dim Porta As String = "25"
+            Dim Host As String = My.Settings.SmtpHost
+            Dim Porta As String = My.Settings.SmtpPort
             Dim Username As String = "GARBETRO-Supporto"
             Dim Password As String = "YOUR_SMTP_PASSWORD"
 

@@ -21,7 +21,7 @@ Public Class frmMDI
 
             Dim Params() As Object
             Dim res As Object
-            res = InvokeWebService.CallWebService("http://203.0.113.10:8083/UltimaVersioneGARBETRO.asmx", "UltimaVersioneGARBETRO", "GetLatestVersion", Params, "", "")
+            res = InvokeWebService.CallWebService(My.Settings.VersionServiceUrl, "UltimaVersioneGARBETRO", "GetLatestVersion", Params, "", "")
 
             If Not res Is Nothing Then
                 If res.ToString <> "" Then
@@ -117,8 +117,7 @@ Public Class frmMDI
                     ' Calcola_Compensi runs on the same connection.
                     strSQL = "UPDATE WCOMP SET MODIFICATO = -1 where id_Periodo = " & rifIDPeriodo
                     Call Connection_Execute(strSQL, connDB, 0)
-                    Call Calcola_Compensi(connDB)
-                    MessageBox.Show("Operazione effettuata correttamente", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    If Calcola_Compensi(connDB) Then MessageBox.Show("Operazione effettuata correttamente", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Catch ex As Exception
                     MessageBox.Show("Errore nella fase di ricalcolo.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Finally

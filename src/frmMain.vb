@@ -90,7 +90,7 @@ Public Class frmMain
                 sSQL = sSQL & ", " & rifIDPeriodo
                 sSQL = sSQL & ", 1"
                 sSQL = sSQL & ", 1 "
-                sSQL = sSQL & ", " & dt.Rows(i).Item("flAssicurato")
+                sSQL = sSQL & ", 0"
                 sSQL = sSQL & ", " & rifUltimoAnno
                 sSQL = sSQL & ", " & rifUltimoMese
                 sSQL = sSQL & ")"

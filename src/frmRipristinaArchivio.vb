@@ -34,7 +34,7 @@ Public Class frmRipristinaArchivio
             End If
             ' The repaired copy goes in the source's folder as RepairedDB.mdb. Substring drops the
             ' last backslash, so it is added back: C:\Dati\arc.mdb gives C:\Dati\RepairedDB.mdb.
-            Generic.RepairMDB(Me.txtDB.Text, Me.txtDB.Text.Substring(0, Me.txtDB.Text.LastIndexOf("\")) & "\" & "RepairedDB.mdb")
+            Generic.RepairMDB(Me.txtDB.Text, Me.txtDB.Text.Substring(0, Me.txtDB.Text.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar})) & "\" & "RepairedDB.mdb")
             MessageBox.Show("Operazione di ripristino completata con successo.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Close()
             frmElencoAziende.Show()

@@ -47,8 +47,8 @@ Public Class frmSelezionaDB
             End If
             ' The folder is stored with its trailing backslash and the file name apart, and Load
             ' joins them back. C:\Dati\Reg.mdb gives "C:\Dati\" and "Reg.mdb".
-            xmlDoc.SelectSingleNode("GARBETRO/LocazioneDB").InnerText = objOpenFile.FileName.Substring(0, objOpenFile.FileName.LastIndexOf("\")) & "\"
-            xmlDoc.SelectSingleNode("GARBETRO/NomeDbRegistro").InnerText = objOpenFile.FileName.Substring(objOpenFile.FileName.LastIndexOf("\") + 1)
+            xmlDoc.SelectSingleNode("GARBETRO/LocazioneDB").InnerText = objOpenFile.FileName.Substring(0, objOpenFile.FileName.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar})) & "\"
+            xmlDoc.SelectSingleNode("GARBETRO/NomeDbRegistro").InnerText = objOpenFile.FileName.Substring(objOpenFile.FileName.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar}) + 1)
             ' Defaults are set only when empty, so folders already stored survive a change of
             ' database.
             If xmlDoc.SelectSingleNode("GARBETRO/PercorsoExport").InnerText = "" Then

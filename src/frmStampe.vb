@@ -36,6 +36,7 @@ Public Class frmStampe
         sPeriodo = UCase(sComboPeriodo)
         strTitoloGriglia = sTitoloGriglia
         IDDipendente = lIDDipendente
+        objRefDtStampa = objDipendenti
         FRAoption.Visible = True
 
         ' Category 1 relabels all four options. Categories 2 and 3 hide the group, leaving
@@ -47,7 +48,7 @@ Public Class frmStampe
             opbStampa3.Text = "Ordine di bonifico"
             opbStampa4.Text = "F24 Accise"
             opbStampa3.Visible = True
-        ElseIf iTipoStampa = 2 Or iTipoStampa = 3 Then
+        ElseIf iTipoStampa = 2 Or iTipoStampa = 3 Or iTipoStampa = Classi.Stampa.TIPO_STAMPA.CONTROLLO_COMPENSI Then
             FRAoption.Visible = False
             opbStampa1.Text = "Elenco Infermieri"
         End If
@@ -1200,6 +1201,8 @@ Public Class frmStampe
                 ' Prints objRefDtStampa, which starts as an empty table; with no rows only the
                 ' column headers appear.
                 AnomalieImport()
+            Case Classi.Stampa.TIPO_STAMPA.CONTROLLO_COMPENSI
+                AnomalieRetributive()
         End Select
 
         ' Every report builder catches its own errors, so this line is also reached after a failed

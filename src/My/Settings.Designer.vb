@@ -54,6 +54,32 @@ Namespace My
                 Return CType(Me("DA201005ConnectionString"),String)
             End Get
         End Property
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://203.0.113.10:8083/UltimaVersioneGARBETRO.asmx")>  _
+        Public ReadOnly Property VersionServiceUrl() As String
+            Get
+                Return CType(Me("VersionServiceUrl"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("smtp.helpdesk.example")>  _
+        Public ReadOnly Property SmtpHost() As String
+            Get
+                Return CType(Me("SmtpHost"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("25")>  _
+        Public ReadOnly Property SmtpPort() As String
+            Get
+                Return CType(Me("SmtpPort"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
