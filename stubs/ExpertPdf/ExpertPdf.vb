@@ -81,16 +81,16 @@ Namespace ExpertPdf.PdfCreator
         Public ReadOnly Property Pages As New PdfPageCollection
 
         ' Una chiamata di wkhtmltopdf con le impostazioni della prima pagina e, come sorgenti, gli
-        ' elementi HTML di tutte le pagine. Il testo dei file HTML è letto nella codifica di sistema,
-        ' quella con cui il programma li scrive. I percorsi del programma usano "\", che Mono
+        ' elementi HTML di tutte le pagine. Il testo dei file HTML è letto in UTF-8, come lo scrive
+        ' FileOpen/PrintLine nel runtime VB di Mono. I percorsi del programma usano "\", che Mono
         ' accetta (MONO_IOMAP) ma wkhtmltopdf no.
         Public Sub Save(ByVal sFilePDF As String)
             sFilePDF = sFilePDF.Replace("\"c, IO.Path.DirectorySeparatorChar)
             Dim Pagina As PdfPage = Pages.Pagine(0)
             Dim m As Margins = Pagina.Margini
             Dim sArgomenti As String = String.Format(Globalization.CultureInfo.InvariantCulture,
-                "-q -s {0} -O {1} -L {2}pt -R {3}pt -T {4}pt -B {5}pt --encoding {6}",
-                Pagina.Formato, Pagina.Orientamento, m.Sinistro, m.Destro, m.Alto, m.Basso, Text.Encoding.Default.WebName)
+                "-q -s {0} -O {1} -L {2}pt -R {3}pt -T {4}pt -B {5}pt --encoding utf-8",
+                Pagina.Formato, Pagina.Orientamento, m.Sinistro, m.Destro, m.Alto, m.Basso)
             For Each p As PdfPage In Pages.Pagine
                 For Each e As ExpertPdf.HtmlToPdf.HtmlToPdfElement In p.Elementi
                     sArgomenti &= " """ & e.Url.Replace("\"c, IO.Path.DirectorySeparatorChar) & """"

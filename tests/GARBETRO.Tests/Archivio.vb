@@ -50,7 +50,8 @@ Public Module Archivio
 End Module
 
 ''' <summary>
-''' Risponde da solo ai MessageBox mostrati mentre è attivo (Sì, altrimenti OK) e ne tiene i testi.
+''' Risponde da solo ai MessageBox mostrati mentre è attivo (Sì, altrimenti OK) e ne tiene i testi;
+''' annulla le finestre di scelta file.
 ''' </summary>
 Public Class Messaggi
     Implements IDisposable
@@ -65,6 +66,8 @@ Public Class Messaggi
 
     Private Sub timer_Tick(sender As Object, e As EventArgs) Handles timer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            ' Finestre di scelta file o cartella: annullate, il nome impostato prima resta.
+            If f.GetType().Name = "DialogForm" AndAlso f.Modal Then f.DialogResult = DialogResult.Cancel
             If f.GetType().Name <> "MessageBoxForm" OrElse f.DialogResult <> DialogResult.None Then Continue For
             Testi.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
             Dim pulsanti As MessageBoxButtons = f.GetType().GetField("msgbox_buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
