@@ -127,6 +127,8 @@ Partial Class frmElencoAziende
         Me.Name = "frmElencoAziende"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Registro Aziende"
+        ' MDI child before its window exists: Mono leaves a stray window when Load sets it
+        Me.MdiParent = frmMDI
         Me.ResumeLayout(False)
 
     End Sub

@@ -69,6 +69,8 @@ Partial Class frmInfo
         Me.Name = "frmInfo"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Info GARBETRO"
+        ' MDI child before its window exists: Mono leaves a stray window when Load sets it
+        Me.MdiParent = frmMDI
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -146,6 +146,8 @@ Partial Class frmInviaSegnalazioni
         Me.Text = "Invia Segnalazioni"
         Me.GroupBox1.ResumeLayout(False)
         Me.GroupBox1.PerformLayout()
+        ' MDI child before its window exists: Mono leaves a stray window when Load sets it
+        Me.MdiParent = frmMDI
         Me.ResumeLayout(False)
 
     End Sub

@@ -254,6 +254,8 @@ Partial Class frmPeriodo
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Selezione periodo"
         Me.GroupBox1.ResumeLayout(False)
+        ' MDI child before its window exists: Mono leaves a stray window when Load sets it
+        Me.MdiParent = frmMDI
         Me.ResumeLayout(False)
 
     End Sub

@@ -202,6 +202,8 @@ Partial Class frmQuadriRedazionali
         Me.GroupBox1.PerformLayout()
         Me.GroupBox3.ResumeLayout(False)
         Me.GroupBox3.PerformLayout()
+        ' MDI child before its window exists: Mono leaves a stray window when Load sets it
+        Me.MdiParent = frmMDI
         Me.ResumeLayout(False)
 
     End Sub

@@ -105,6 +105,8 @@ Partial Class frmRipristinaArchivio
         Me.Text = "Ripristina Archivio"
         Me.GroupBox1.ResumeLayout(False)
         Me.GroupBox1.PerformLayout()
+        ' MDI child before its window exists: Mono leaves a stray window when Load sets it
+        Me.MdiParent = frmMDI
         Me.ResumeLayout(False)
 
     End Sub

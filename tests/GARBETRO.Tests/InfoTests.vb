@@ -5,10 +5,11 @@ Public Class InfoTests
     Public Sub Info_MostraLaVersione()
         Dim frm As New GARBETRO.frmInfo
         Try
-            frm.Show()
+            ' finestra figlia di frmMDI, che qui non è mostrata: il caricamento si esegue a mano
+            Archivio.Clicca(frm, "frmInfo_Load")
             Assert.Contains("02.00.05", frm.lblVersione.Text)
         Finally
-            frm.Close()
+            frm.Dispose()
         End Try
     End Sub
 
