@@ -1,8 +1,9 @@
 Public Class frmSpostaDipendenti
     
     Private Sub cmdChiudi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdChiudi.Click
-        Me.Dispose()
+        ' Mono: Dispose before Close leaves the ShowDialog caller disabled, so Close first.
         Me.Close()
+        Me.Dispose()
     End Sub
 
     Private Sub frmSpostaDipendenti_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -68,8 +68,9 @@ Public Class frmStampe
     'Purpose   : Chiude form 
     '*****************************************************************************
     Private Sub cmdChiudi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdChiudi.Click
-        Dispose()
+        ' Mono: Dispose before Close leaves the ShowDialog caller disabled, so Close first.
         Me.Close()
+        Dispose()
     End Sub
 
     'FUNZIONI

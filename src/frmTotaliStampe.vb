@@ -528,8 +528,9 @@ Public Class frmTotaliStampe
                                                                lstCompensi.Sorting)
     End Sub
     Private Sub cmdUscita_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUscita.Click
-        Me.Dispose()
+        ' Mono: Dispose before Close leaves the ShowDialog caller disabled, so Close first.
         Me.Close()
+        Me.Dispose()
     End Sub
     ''' <summary>
     ''' Checks the data, asks for the target through frmExport and writes the plain file. It then

@@ -95,7 +95,33 @@ Namespace Global.System.Data.OleDb
                 End If
             End If
 
-            Return String.Concat(t)
+            ' A Jet Yes/No column is never Null: ADD COLUMN x BIT gives 0 in rows that omit it.
+            Return Regex.Replace(String.Concat(t), "(?i)(\bADD\s+COLUMN\s+\S+\s+BIT\b)(?!\s+NOT\b)", "$1 NOT NULL DEFAULT 0")
+        End Function
+
+        ''' <summary>Result positions of the SELECT items named with AS (Jet keeps those names as they are): counted
+        ''' from the start before the first "*" item, from the end after the last one.</summary>
+        Friend Shared Function ColonneConAlias(ByVal sSql As String, ByVal nColonne As Integer) As HashSet(Of Integer)
+            Dim esito As New HashSet(Of Integer)
+            Dim t As List(Of String) = (From m As Match In rxToken.Matches(sSql) Where m.Value.Trim() <> "" Select m.Value).ToList()
+            Dim voci As New List(Of List(Of String)) From {New List(Of String)}
+            Dim nLivello As Integer = 0
+            Dim iSelect As Integer = t.FindIndex(Function(x) x.ToUpperInvariant() = "SELECT")
+            If iSelect < 0 Then Return esito
+            For i As Integer = iSelect + 1 To t.Count - 1
+                If nLivello = 0 AndAlso t(i).ToUpperInvariant() = "FROM" Then Exit For
+                If t(i) = "(" Then nLivello += 1
+                If t(i) = ")" Then nLivello -= 1
+                If nLivello = 0 AndAlso t(i) = "," Then voci.Add(New List(Of String)) Else voci.Last().Add(t(i))
+            Next
+            Dim iPrimo As Integer = voci.FindIndex(Function(v) v.Count > 0 AndAlso v.Last() = "*")
+            Dim iUltimo As Integer = voci.FindLastIndex(Function(v) v.Count > 0 AndAlso v.Last() = "*")
+            For k As Integer = 0 To voci.Count - 1
+                If voci(k).Count < 2 OrElse voci(k)(voci(k).Count - 2).ToUpperInvariant() <> "AS" Then Continue For
+                If iPrimo < 0 OrElse k < iPrimo Then esito.Add(k)
+                If iUltimo >= 0 AndAlso k > iUltimo Then esito.Add(nColonne - (voci.Count - k))
+            Next
+            Return esito
         End Function
 
         ''' <summary>Index of the nearest token that is not blank, before (-1) or after (1) i; -1 if none.</summary>

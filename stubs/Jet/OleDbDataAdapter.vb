@@ -31,13 +31,15 @@ Namespace Global.System.Data.OleDb
                     Dim objSchema As DataTable = Nothing
                     Dim colonne(r.FieldCount - 1) As DataColumn
                     Dim nomi As New List(Of String)
+                    Dim conAlias As HashSet(Of Integer) = JetSql.ColonneConAlias(SelectCommand.CommandText, r.FieldCount)
                     For i As Integer = 0 To r.FieldCount - 1
                         Dim sNome As String = r.GetName(i)
                         Dim nUguali As Integer = 0
                         For j As Integer = 0 To r.FieldCount - 1
                             If String.Equals(r.GetName(j), sNome, StringComparison.OrdinalIgnoreCase) Then nUguali += 1
                         Next
-                        If nUguali > 1 Then
+                        ' A name given with AS stays as it is; only the others become "Table.Column".
+                        If nUguali > 1 AndAlso Not conAlias.Contains(i) Then
                             If objSchema Is Nothing Then objSchema = r.GetSchemaTable()
                             sNome = objSchema.Rows(i)("BaseTableName") & "." & sNome
                         End If

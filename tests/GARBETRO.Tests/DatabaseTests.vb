@@ -329,4 +329,22 @@ Public Class DatabaseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Apri_ArchivioDiVersioneVecchiaAggiornato()
+        Using m As New Messaggi
+            Archivio.Prepara()
+            Azienda("VECC")
+            ' un archivio di prima della 1.0.6, senza le colonne del 12 gennaio
+            Esegui("ALTER TABLE WCOMP DROP COLUMN fl12Gennaio")
+            Esegui("ALTER TABLE WRDip DROP COLUMN [12Gennaio]")
+            Esegui("UPDATE AZIENDA SET Versione = '01.00.05'")
+            Assert.False(Generic.IsInvalidDbAzienda("VECC"))
+            Assert.Equal("La versione dell'archivio non è aggiornata." & vbLf & "Sarà effettuato l'aggiornamento automatico", m.Testi.First)
+            Assert.Equal("02.00.05", Leggi("SELECT Versione FROM AZIENDA").Rows(0)(0))
+            ' la colonna Sì/No aggiunta non resta mai vuota, come in Jet
+            Esegui("INSERT INTO WCOMP (id_Dipendente, ID_Periodo, Riga) VALUES (1, " & Main.rifIDPeriodo & ", 1)")
+            Assert.Equal(1, Conta("SELECT * FROM WCOMP WHERE fl12Gennaio = 0"))
+        End Using
+    End Sub
+
 End Class

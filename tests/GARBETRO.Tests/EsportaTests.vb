@@ -1,0 +1,83 @@
+' Esporta (frmTotaliStampe): la denuncia di un'azienda fatta dal template, con due infermieri, esce
+' in <cartella>/<nome>.dmi: riga di testa di 170 caratteri, poi il file compresso e cifrato con RSA
+' a 1024 bit, in righe di " " + 169 caratteri Base64 (l'ultima completata con "#").
+Imports System.Reflection
+Imports GARBETRO
+
+Public Class EsportaTests
+
+    <Fact>
+    Public Sub Esporta_TestaEBlocchiRsa()
+        Archivio.Prepara()
+        ' come all'avvio: il controllo del registro imposta AppVersion
+        Assert.False(Generic.IsInvalidDbRegistro())
+        File.Copy(Generic.GetApplicationPath() & "Template\dbGarbetroBase.mdb", Generic.GetLocazioneDB() & "dbGarbetroESPOC.mdb", True)
+        Main.rifCodAzienda = "ESPO"
+        Main.rifTipoRAI = "C"
+        Main.rifUltimoMese = "3"
+        Main.rifUltimoAnno = "2024"
+        Main.rifIDPeriodo = 1
+        For Each sSql As String In {
+            "UPDATE AZIENDA SET Cod_Azienda = 'ESPO', Ragione_Sociale1 = 'STUDIO PROVA', Cod_Fiscale = '12345678903', Indirizzo = 'VIA ROMA 1', Cap = '00100', Localita = 'ROMA', Provincia = 'RM'",
+            "INSERT INTO STORICO_AZ (Anno_Rif, Mese_Rif) VALUES (2024, 3)",
+            "INSERT INTO DIPENDENTI (Cod_fiscale, Cognome, Nome, Data_nascita, Loc_nascita, Prov_nascita, Sesso, Indirizzo, Loc_residenza, Prov_residenza, Cap_residenza, Nazione_residenza) VALUES " &
+                "('RSSMRA85T10A562S', 'ROSSI', 'MARIO', '10/12/1985', 'ROMA', 'RM', 'M', 'VIA VERDI 2', 'ROMA', 'RM', '00100', 'ITALIA'), " &
+                "('BNCMRA90C65H501Z', 'BIANCHI', 'MARIA', '25/03/1990', 'ROMA', 'RM', 'F', 'VIA NAPOLI 3', 'ROMA', 'RM', '00185', 'ITALIA')",
+            "INSERT INTO STORICO_DIP (ID_Dipendente, ID_Periodo, Attivo, Nuovo, Modificato) SELECT id_Dipendente, 1, -1, -1, -1 FROM DIPENDENTI",
+            "INSERT INTO WCOMP (id_Dipendente, ID_Periodo, Riga, Cod_Qualifica, Compenso, Imponibile, nMesi, Anno_Comp, Mese_Comp, flAssicurato, Cod_ARP, fl12Gennaio, Modificato) VALUES " &
+                "(1, 1, 1, 1, 1000, 800, 1, 2024, 3, -1, 1, 0, -1), (1, 1, 2, 1, 500, 500, 1, 2024, 2, 0, 1, 0, -1), (2, 1, 1, 1, 300, 300, 1, 2024, 3, -1, 1, 0, -1)",
+            "INSERT INTO WMESIC (ID_Compenso, Mese_Cop, Anno_Cop) VALUES (1, 3, 2024), (2, 2, 2024), (3, 3, 2024)"}
+            ManageDB.Query_Execute(sSql, "ESPO")
+        Next
+        Assert.True(Main.Calcola_Compensi())
+
+        Dim sCartella As String = Path.Combine(Path.GetTempPath(), "EsportaTests")
+        If Directory.Exists(sCartella) Then Directory.Delete(sCartella, True)
+        Directory.CreateDirectory(sCartella)
+
+        ' Esporta, e in frmExport nome e cartella, poi Avvia
+        Dim frmEx As frmExport = Global.GARBETRO.My.MyProject.Forms.frmExport
+        AddHandler frmEx.Shown, Sub()
+                                    frmEx.txtNomeFile.Text = "Denuncia"
+                                    frmEx.txtCartella.Text = sCartella
+                                    Archivio.Clicca(frmEx, "cmdAvvia_Click")
+                                End Sub
+        Dim frm As New frmTotaliStampe
+        Using m As New Messaggi
+            Try
+                Archivio.Clicca(frm, "cmdEsporta_Click")
+            Finally
+                frmEx.Dispose()
+            End Try
+            Assert.Equal({"La procedura di export è terminata correttamente."}, m.Testi)
+        End Using
+
+        ' solo il .dmi: file in chiaro, _copy, .tar e _GARBETROCriptato tolti
+        Dim sDmi As String = Directory.GetFiles(sCartella).Single()
+        Assert.Equal("Denuncia.dmi", Path.GetFileName(sDmi))
+        Dim righe() As String = File.ReadAllText(sDmi).Split({vbCrLf}, StringSplitOptions.None)
+        Assert.Equal("101" & "12345678903".PadRight(16) & Space(70) & "02.00.05ENP12" & Space(10) & "202403" & Space(22) & "ESPO" & Space(3) & "202403" & New String("0"c, 17), righe(0))
+        Assert.Equal(170, righe(0).Length)
+        Assert.All(righe.Skip(1), Sub(r) Assert.Matches("^ [A-Za-z0-9+/=#]{169}$", r))
+        Dim sBase64 As String = String.Concat(righe.Skip(1).Select(Function(r) r.Substring(1))).TrimEnd("#"c)
+
+        ' ogni blocco RSA di 128 byte è un Base64 di 172 caratteri
+        Assert.Equal(0, sBase64.Length Mod 172)
+        Dim nBlocchi As Integer = sBase64.Length \ 172
+        For i As Integer = 0 To nBlocchi - 1
+            Assert.Equal(128, Convert.FromBase64String(sBase64.Substring(i * 172, 172)).Length)
+        Next
+
+        ' il file in chiaro, rifatto da EsportaGS e compresso come CriptaFile, sta in 117 byte per blocco
+        Dim sChiaro As String = Path.Combine(sCartella, "chiaro.txt")
+        Dim frm2 As New frmTotaliStampe
+        frm2.sr = New StreamWriter(sChiaro)
+        Assert.Equal(1, GetType(frmTotaliStampe).GetMethod("EsportaGS", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm2, Nothing))
+        frm2.sr.Close()
+        Call New Zip().Comprimi(sChiaro, sChiaro & ".tar")
+        Assert.Equal(CInt(Math.Ceiling(New FileInfo(sChiaro & ".tar").Length / 117)), nBlocchi)
+        frm.Dispose()
+        frm2.Dispose()
+    End Sub
+
+End Class
