@@ -41,6 +41,36 @@ Public Module Archivio
         Return registro
     End Function
 
+    ''' <summary>Copia del template come archivio dell'azienda sCod, con il periodo 03/2024 aperto e la riga in AZIENDE.</summary>
+    Public Sub Azienda(ByVal sCod As String)
+        File.Copy(GARBETRO.Generic.GetApplicationPath() & "Template\dbGarbetroBase.mdb", GARBETRO.Generic.GetLocazioneDB() & "dbGarbetro" & sCod & "C.mdb", True)
+        GARBETRO.Main.rifCodAzienda = sCod
+        GARBETRO.Main.rifTipoRAI = "C"
+        GARBETRO.Main.rifUltimoMese = "3"
+        GARBETRO.Main.rifUltimoAnno = "2024"
+        Esegui("INSERT INTO STORICO_AZ (Anno_Rif, Mese_Rif) VALUES (2024, 3)")
+        GARBETRO.ManageDB.Query_Execute("INSERT INTO AZIENDE (CodAzienda, RagioneSociale, UltimoMese, UltimoAnno, tipoRAI) VALUES ('" & sCod & "', 'Prova', '03', '2024', 'C')", "")
+        GARBETRO.Main.rifIDPeriodo = Leggi("SELECT MAX(ID_Periodo) AS Id FROM STORICO_AZ").Rows(0)("Id")
+    End Sub
+
+    Public Sub Esegui(ByVal sSql As String)
+        GARBETRO.ManageDB.Query_Execute(sSql, GARBETRO.Main.rifCodAzienda)
+    End Sub
+
+    Public Function Leggi(ByVal sSql As String, Optional ByVal sCod As String = Nothing) As DataTable
+        Dim dt As New DataTable
+        GARBETRO.ManageDB.Query_Select(sSql, If(sCod, GARBETRO.Main.rifCodAzienda), dt)
+        Return dt
+    End Function
+
+    Public Function Conta(ByVal sSql As String) As Integer
+        Return Leggi(sSql).Rows.Count
+    End Function
+
+    Public Sub Invoca(ByVal frm As Object, ByVal sMetodo As String)
+        frm.GetType().GetMethod(sMetodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
+    End Sub
+
     ''' <summary>Esegue il gestore di un evento privato di un form (es. "cmdSalva_Click").</summary>
     Public Sub Clicca(ByVal frm As Object, ByVal gestore As String)
         frm.GetType().GetMethod(gestore, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance) _

@@ -1,40 +1,9 @@
 ' Archivi (stand-in Jet su SQLite e script spediti): controlli di avvio, nuova azienda, calcolo dei
 ' contributi, mese successivo, aggiornamento tabelle, navigazione infermieri, CopyData, RepairMDB;
 ' sempre attraverso il codice del programma, su archivi fatti dagli script di src/Template e src/DB.
-Imports System.Reflection
 Imports GARBETRO
 
 Public Class DatabaseTests
-
-    ''' <summary>Copia del template come archivio dell'azienda sCod, con il periodo 03/2024 aperto e la riga in AZIENDE.</summary>
-    Private Shared Sub Azienda(ByVal sCod As String)
-        File.Copy(Generic.GetApplicationPath() & "Template\dbGarbetroBase.mdb", Generic.GetLocazioneDB() & "dbGarbetro" & sCod & "C.mdb", True)
-        Main.rifCodAzienda = sCod
-        Main.rifTipoRAI = "C"
-        Main.rifUltimoMese = "3"
-        Main.rifUltimoAnno = "2024"
-        Esegui("INSERT INTO STORICO_AZ (Anno_Rif, Mese_Rif) VALUES (2024, 3)")
-        ManageDB.Query_Execute("INSERT INTO AZIENDE (CodAzienda, RagioneSociale, UltimoMese, UltimoAnno, tipoRAI) VALUES ('" & sCod & "', 'Prova', '03', '2024', 'C')", "")
-        Main.rifIDPeriodo = Leggi("SELECT MAX(ID_Periodo) AS Id FROM STORICO_AZ").Rows(0)("Id")
-    End Sub
-
-    Private Shared Sub Esegui(ByVal sSql As String)
-        ManageDB.Query_Execute(sSql, Main.rifCodAzienda)
-    End Sub
-
-    Private Shared Function Leggi(ByVal sSql As String, Optional ByVal sCod As String = Nothing) As DataTable
-        Dim dt As New DataTable
-        ManageDB.Query_Select(sSql, If(sCod, Main.rifCodAzienda), dt)
-        Return dt
-    End Function
-
-    Private Shared Function Conta(ByVal sSql As String) As Integer
-        Return Leggi(sSql).Rows.Count
-    End Function
-
-    Private Shared Sub Invoca(ByVal frm As Object, ByVal sMetodo As String)
-        frm.GetType().GetMethod(sMetodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
-    End Sub
 
     <Fact>
     Public Sub Avvio_IniERegistro()

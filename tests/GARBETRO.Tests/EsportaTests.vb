@@ -11,15 +11,9 @@ Public Class EsportaTests
         Archivio.Prepara()
         ' come all'avvio: il controllo del registro imposta AppVersion
         Assert.False(Generic.IsInvalidDbRegistro())
-        File.Copy(Generic.GetApplicationPath() & "Template\dbGarbetroBase.mdb", Generic.GetLocazioneDB() & "dbGarbetroESPOC.mdb", True)
-        Main.rifCodAzienda = "ESPO"
-        Main.rifTipoRAI = "C"
-        Main.rifUltimoMese = "3"
-        Main.rifUltimoAnno = "2024"
-        Main.rifIDPeriodo = 1
+        Archivio.Azienda("ESPO")
         For Each sSql As String In {
             "UPDATE AZIENDA SET Cod_Azienda = 'ESPO', Ragione_Sociale1 = 'STUDIO PROVA', Cod_Fiscale = '12345678903', Indirizzo = 'VIA ROMA 1', Cap = '00100', Localita = 'ROMA', Provincia = 'RM'",
-            "INSERT INTO STORICO_AZ (Anno_Rif, Mese_Rif) VALUES (2024, 3)",
             "INSERT INTO DIPENDENTI (Cod_fiscale, Cognome, Nome, Data_nascita, Loc_nascita, Prov_nascita, Sesso, Indirizzo, Loc_residenza, Prov_residenza, Cap_residenza, Nazione_residenza) VALUES " &
                 "('RSSMRA85T10A562S', 'ROSSI', 'MARIO', '10/12/1985', 'ROMA', 'RM', 'M', 'VIA VERDI 2', 'ROMA', 'RM', '00100', 'ITALIA'), " &
                 "('BNCMRA90C65H501Z', 'BIANCHI', 'MARIA', '25/03/1990', 'ROMA', 'RM', 'F', 'VIA NAPOLI 3', 'ROMA', 'RM', '00185', 'ITALIA')",
@@ -27,7 +21,7 @@ Public Class EsportaTests
             "INSERT INTO WCOMP (id_Dipendente, ID_Periodo, Riga, Cod_Qualifica, Compenso, Imponibile, nMesi, Anno_Comp, Mese_Comp, flAssicurato, Cod_ARP, fl12Gennaio, Modificato) VALUES " &
                 "(1, 1, 1, 1, 1000, 800, 1, 2024, 3, -1, 1, 0, -1), (1, 1, 2, 1, 500, 500, 1, 2024, 2, 0, 1, 0, -1), (2, 1, 1, 1, 300, 300, 1, 2024, 3, -1, 1, 0, -1)",
             "INSERT INTO WMESIC (ID_Compenso, Mese_Cop, Anno_Cop) VALUES (1, 3, 2024), (2, 2, 2024), (3, 3, 2024)"}
-            ManageDB.Query_Execute(sSql, "ESPO")
+            Archivio.Esegui(sSql)
         Next
         Assert.True(Main.Calcola_Compensi())
 

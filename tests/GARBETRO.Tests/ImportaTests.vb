@@ -10,25 +10,11 @@ Public Class ImportaTests
         Return sRecord.PadRight(141) & Space(4) & "GS20240301" & n.ToString("00000") & New String("*"c, 10)
     End Function
 
-    Private Shared Function Conta(ByVal sSql As String) As Integer
-        Dim dt As New DataTable
-        GARBETRO.ManageDB.Query_Select(sSql, GARBETRO.Main.rifCodAzienda, dt)
-        Return dt.Rows.Count
-    End Function
-
     <Fact>
     Public Sub Importa_InfermieriCompensiEAnomalie()
         ' azienda IMPT: copia del template fatto dallo script, periodo 03/2024 aperto
         Archivio.Prepara()
-        File.Copy(Path.Combine(Archivio.Cartella, "Template", "dbGarbetroBase.mdb"), GARBETRO.Generic.GetLocazioneDB() & "dbGarbetroIMPTC.mdb")
-        GARBETRO.Main.rifCodAzienda = "IMPT"
-        GARBETRO.Main.rifTipoRAI = "C"
-        GARBETRO.Main.rifUltimoMese = "03"
-        GARBETRO.Main.rifUltimoAnno = "2024"
-        GARBETRO.ManageDB.Query_Execute("INSERT INTO STORICO_AZ (Anno_Rif, Mese_Rif) VALUES (2024, 3)", "IMPT")
-        Dim dt As New DataTable
-        GARBETRO.ManageDB.Query_Select("SELECT MAX(ID_Periodo) AS Id FROM STORICO_AZ", "IMPT", dt)
-        GARBETRO.Main.rifIDPeriodo = dt.Rows(0)("Id")
+        Archivio.Azienda("IMPT")
 
         Dim zeri As String = New String("0"c, 36)
         Dim righe() As String = {

@@ -1,33 +1,20 @@
 ' Stampe (frmStampe): la Denuncia Aziendale con "Genera PDF" su un'azienda fatta dal template, e la
 ' stampa dei dati incompleti da frmControlloTotaliStampe. L'HTML è quello che frmStampe passa al PDF
 ' (WBAnteprima.DocumentText, tramite lo stand-in mono-webkit).
-Imports System.Reflection
 
 Public Class StampeTests
 
-    ' Istanza predefinita di un form del programma (My.Forms, che fuori dal programma non si vede).
-    Private Shared Function Predefinito(ByVal sForm As String) As Object
-        Dim oForms As Object = GetType(GARBETRO.frmStampe).Assembly.GetType("GARBETRO.My.MyProject") _
-            .GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
-        Return oForms.GetType().GetProperty(sForm).GetValue(oForms)
-    End Function
-
-    Private Shared ReadOnly sCartella As String = Path.Combine(Path.GetTempPath(), "StampeTests") & Path.DirectorySeparatorChar
     Private Shared ReadOnly sStampe As String = GARBETRO.Generic.GetApplicationPath() & "Stampe"
 
-    ' Azienda STAM dallo script del template, in una cartella propria che fa anche da cartella dei PDF.
+    ' Azienda STAM dal template; la cartella del programma, senza PDF, fa da cartella dei PDF.
     Private Shared Sub PreparaAzienda()
-        If Directory.Exists(sCartella) Then Directory.Delete(sCartella, True)
-        Directory.CreateDirectory(sCartella)
-        Directory.CreateDirectory(sStampe)
-        Archivio.CreaDb(Path.Combine(Archivio.CartellaSorgenti(), "Template", "dbGarbetroBase.sql"), sCartella & "dbGarbetroSTAMC.mdb")
-        File.WriteAllText(GARBETRO.Generic.GetApplicationPath() & "IniGarbetro.xml", "<GARBETRO><LocazioneDB>" & sCartella & "</LocazioneDB><NomeDbRegistro />" &
-                          "<PercorsoExport /><PercorsoImport /><PercorsoStampePDF>" & sCartella & "</PercorsoStampePDF></GARBETRO>")
-        GARBETRO.Main.rifCodAzienda = "STAM"
-        GARBETRO.Main.rifTipoRAI = "C"
+        Archivio.Prepara()
+        Archivio.Azienda("STAM")
         GARBETRO.Main.rifRagSocAzienda = "STUDIO PROVA SRL"
-        GARBETRO.Main.rifUltimoMese = "03"
-        GARBETRO.Main.rifUltimoAnno = "2024"
+        Directory.CreateDirectory(sStampe)
+        For Each sPdf As String In Directory.GetFiles(Archivio.Cartella, "*.PDF")
+            File.Delete(sPdf)
+        Next
     End Sub
 
     <Fact>
@@ -35,10 +22,10 @@ Public Class StampeTests
         PreparaAzienda()
         GARBETRO.ManageDB.Query_Execute("INSERT INTO WRAG (Descrizione, N_coll, Imponibile, Debito) VALUES ('Infermieri assicurati', 2, 1500, 300.5)", "STAM")
         GARBETRO.ManageDB.Query_Execute("INSERT INTO WRAG (Descrizione, N_coll, Imponibile, Debito) VALUES ('Infermieri non assicurati', 1, 800, 120.25)", "STAM")
-        Dim frm As GARBETRO.frmStampe = Predefinito("frmStampe")
+        Dim frm As GARBETRO.frmStampe = Global.GARBETRO.My.MyProject.Forms.frmStampe
         Dim sHtml As String = ""
         ' Come l'utente: Genera PDF, Stampa, e nel dialogo del nome del file "Genera PDF".
-        Dim frmPdf As GARBETRO.frmGeneraPDF = Predefinito("frmGeneraPDF")
+        Dim frmPdf As GARBETRO.frmGeneraPDF = Global.GARBETRO.My.MyProject.Forms.frmGeneraPDF
         AddHandler frmPdf.Shown, Sub(s, e) Archivio.Clicca(s, "cmdAvvia_Click")
         AddHandler frm.Shown, Sub()
                                   frm.chkPDF.Checked = True
@@ -60,7 +47,7 @@ Public Class StampeTests
         Assert.Contains("Infermieri non assicurati", sHtml)
         Assert.Contains("1.500,00", sHtml)
         Assert.Contains("TOTALE DA VERSARE: &nbsp;&nbsp;420,75", sHtml)
-        Dim sPdf As String = Directory.GetFiles(sCartella, "*.PDF").Single()
+        Dim sPdf As String = Directory.GetFiles(Archivio.Cartella, "*.PDF").Single()
         Assert.Equal("GARBETRO_Denuncia Aziendale_STAM_marzo2024.PDF", Path.GetFileName(sPdf))
         Assert.StartsWith("%PDF", File.ReadAllText(sPdf))
         Assert.Empty(Directory.GetFiles(sStampe))
@@ -77,7 +64,7 @@ Public Class StampeTests
         Next
         Dim dt As DataTable = GARBETRO.Main.ControlliPreStampe(1)
         Dim frmControllo As New GARBETRO.frmControlloTotaliStampe
-        Dim frm As GARBETRO.frmStampe = Predefinito("frmStampe")
+        Dim frm As GARBETRO.frmStampe = Global.GARBETRO.My.MyProject.Forms.frmStampe
         Dim sHtml As String = "", bOpzioni As Boolean = True
         AddHandler frmControllo.Shown, Sub()
                                            Archivio.Clicca(frmControllo, "cmdStampa_Click")
