@@ -649,12 +649,12 @@ Public Class Generic
         Try
             Dim buffer As Byte()
             Dim fs As FileStream = IO.File.OpenRead(file)
-            ReDim buffer(CInt(fs.Length))
+            ReDim buffer(CInt(fs.Length) - 1)
             fs.Read(buffer, 0, buffer.Length)
             ' Entry names are relative to basepath and lowercased.
             Dim entry As New ICSharpCode.SharpZipLib.Zip.ZipEntry(file.Replace(basepath, String.Empty).ToLower)
             entry.DateTime = DateTime.Now
-            entry.Size = fs.Length + 1
+            entry.Size = fs.Length
             ' The one Crc32 instance is shared by all entries, so it is reset before each file's
             ' checksum.
             crc.Reset()

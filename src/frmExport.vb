@@ -106,9 +106,9 @@ Public Class frmExport
             percorsoFileDMI = txtCartella.Text & "\" & txtNomeFile.Text
             percorsoFileDARCDMI = txtCartella.Text & "\" & txtNomeFile.Text & "GARBETRO"
 
-            If System.IO.File.Exists(percorsoFileDMI & ".DMI") Then
+            If System.IO.File.Exists(percorsoFileDMI & ".dmi") Then
                 If MessageBox.Show("Il file risulta già presente. Si desidera sovrascriverlo?", "GARBETRO", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-                    System.IO.File.Delete(percorsoFileDMI & ".DMI")
+                    System.IO.File.Delete(percorsoFileDMI & ".dmi")
                 Else
                     Exit Sub
                 End If

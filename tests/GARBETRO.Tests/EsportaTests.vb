@@ -29,22 +29,26 @@ Public Class EsportaTests
         If Directory.Exists(sCartella) Then Directory.Delete(sCartella, True)
         Directory.CreateDirectory(sCartella)
 
-        ' Esporta, e in frmExport nome e cartella, poi Avvia
-        Dim frmEx As frmExport = Global.GARBETRO.My.MyProject.Forms.frmExport
-        AddHandler frmEx.Shown, Sub()
-                                    frmEx.txtNomeFile.Text = "Denuncia"
-                                    frmEx.txtCartella.Text = sCartella
-                                    Archivio.Clicca(frmEx, "cmdAvvia_Click")
-                                End Sub
+        ' Esporta, e in frmExport nome e cartella, poi Avvia; la seconda volta, con lo stesso nome,
+        ' si chiede di sovrascrivere e la risposta è Sì
         Dim frm As New frmTotaliStampe
-        Using m As New Messaggi
-            Try
-                Archivio.Clicca(frm, "cmdEsporta_Click")
-            Finally
-                frmEx.Dispose()
-            End Try
-            Assert.Equal({"La procedura di export è terminata correttamente."}, m.Testi)
-        End Using
+        For Each attesi As String() In {({"La procedura di export è terminata correttamente."}),
+                                        ({"Il file risulta già presente. Si desidera sovrascriverlo?", "La procedura di export è terminata correttamente."})}
+            Dim frmEx As frmExport = Global.GARBETRO.My.MyProject.Forms.frmExport
+            AddHandler frmEx.Shown, Sub()
+                                        frmEx.txtNomeFile.Text = "Denuncia"
+                                        frmEx.txtCartella.Text = sCartella
+                                        Archivio.Clicca(frmEx, "cmdAvvia_Click")
+                                    End Sub
+            Using m As New Messaggi
+                Try
+                    Archivio.Clicca(frm, "cmdEsporta_Click")
+                Finally
+                    frmEx.Dispose()
+                End Try
+                Assert.Equal(attesi, m.Testi)
+            End Using
+        Next
 
         ' solo il .dmi: file in chiaro, _copy, .tar e _GARBETROCriptato tolti
         Dim sDmi As String = Directory.GetFiles(sCartella).Single()

@@ -49,9 +49,16 @@ Public Class ServiziTests
                 Dim sEml As String = File.ReadAllText(Directory.GetFiles(sPosta, "*.eml").Single)
                 Dim iInizio As Integer = sEml.IndexOf(vbCrLf & vbCrLf, sEml.IndexOf("application/octet-stream")) + 4
                 Dim zip As New ZipArchive(New MemoryStream(Convert.FromBase64String(sEml.Substring(iInizio, sEml.IndexOf("--", iInizio) - iInizio))))
-                Using r As New StreamReader(zip.Entries.Single(Function(x) x.FullName.Contains("garbetroerrori_")).Open)
-                    Assert.Contains("Errore di prova", r.ReadToEnd)
+                ' l'XML zippato ha i byte esatti del file che il programma scrive, e si legge
+                Directory.CreateDirectory(Generic.GetApplicationPath() & "Segnalazioni\Rifatto")
+                Dim sXml As String = GetType(frmInviaSegnalazioni).GetMethod("GeneraXMLErrori", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {"errori.xml", "Rifatto"})
+                Dim zippato As New MemoryStream
+                Using s As Stream = zip.Entries.Single(Function(x) x.FullName.Contains("garbetroerrori_")).Open
+                    s.CopyTo(zippato)
                 End Using
+                Assert.Equal(File.ReadAllBytes(sXml), zippato.ToArray)
+                zippato.Position = 0
+                Assert.Contains("Errore di prova", Xml.Linq.XDocument.Load(zippato).ToString)
                 Using s As Stream = zip.Entries.Single(Function(x) x.FullName.Contains("prov_mdbperiodo_")).Open, c As FileStream = File.Create(Generic.GetLocazioneDB() & "dbGarbetroCOPIAC.mdb")
                     s.CopyTo(c)
                 End Using
