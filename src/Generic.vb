@@ -301,10 +301,10 @@ Public Class Generic
         Try
             If Directory.Exists(GetApplicationPath() & "\Template") = False Then
                 MessageBox.Show("Cartella '\Template' non trovata", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Return False
+                Return True
             ElseIf File.Exists(GetApplicationPath() & "\Template\dbGarbetroBase.mdb") = False Then
                 MessageBox.Show("File 'dbGarbetroBase.mdb' non trovato", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Return False
+                Return True
             End If
         Catch ex As Exception
             bResult = True
@@ -607,8 +607,10 @@ Public Class Generic
                 s.Finish()
                 s.Close()
             Catch ex As Exception
-                ' A partial archive is deleted and the caller receives no exception.
+                ' A partial archive is closed and deleted, and the error goes on to the caller.
+                If s IsNot Nothing Then s.Close()
                 File.Delete(path2Save & name)
+                Throw
             End Try
         Catch ex As Exception
             Throw ex
@@ -630,11 +632,7 @@ Public Class Generic
             For Each dir As String In dirs
                 AddFolder(s, dir, crc, basepath)
                 If recursive Then
-                    Dim diri() As String = Directory.GetDirectories(path)
-                    For Each Dire As String In diri
-                        path &= "\" & New DirectoryInfo(Dire).Name
-                        AddToZip(Dire, s, crc, basepath, recursive)
-                    Next
+                    AddToZip(dir, s, crc, basepath, recursive)
                 End If
             Next
         Catch e As Exception
@@ -662,6 +660,7 @@ Public Class Generic
             entry.Crc = crc.Value
             s.PutNextEntry(entry)
             s.Write(buffer, 0, buffer.Length)
+            fs.Close()
         Catch ex As Exception
             Throw ex
         End Try
@@ -673,7 +672,7 @@ Public Class Generic
         ' ---------------------------------------
         Try
             Dim entry As ICSharpCode.SharpZipLib.Zip.ZipEntry
-            If basepath = "" Then
+            If basepath <> "" Then
                 entry = New ICSharpCode.SharpZipLib.Zip.ZipEntry(file.Replace(basepath, String.Empty).ToLower)
             Else
                 entry = New ICSharpCode.SharpZipLib.Zip.ZipEntry(file)

@@ -29,6 +29,8 @@ Friend Class InvokeWebService
             '-- Crea e legge la descrizione del servizio
             Dim description As System.Web.Services.Description.ServiceDescription = _
                System.Web.Services.Description.ServiceDescription.Read(stream)
+            stream.Close()
+            client.Dispose()
 
             '-- Inizializza un ServiceDescriptionImporter
             Dim importer As System.Web.Services.Description.ServiceDescriptionImporter = _

@@ -509,7 +509,7 @@ Public Class ManageDB
 
         Catch exception As Exception
 
-            RegistraErrore(rifCodAzienda, "ManageDB", "CopyData", [Err].Number, [Err].Description + " - " + sSql)
+            RegistraErrore(rifCodAzienda, "ManageDB", "CopyData", [Err].Number, [Err].Description + " - " + selectSource)
 
             Throw exception
 

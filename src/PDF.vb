@@ -15,13 +15,14 @@ Public Class PDF
         ' Orientamento "O", the default, gives landscape. Any other value, including lowercase
         ' "o", gives portrait.
         Dim ITpageOrientation As PageOrientation
+        Dim document As Document = Nothing
         Try
 
             ' set LicenseKey  (Not required, but recommended)
             ExpertPdf.PdfCreator.LicensingManager.LicenseKey = "YOUR-EXPERTPDF-LICENSE-KEY"
 
             ' Create the PDF document
-            Dim document As Document = New Document()
+            document = New Document()
 
             'Imposta il tipo di orientamento
             ITpageOrientation = IIf(Orientamento = "O", PageOrientation.Landscape, PageOrientation.Portrait)
@@ -102,6 +103,7 @@ Public Class PDF
             document = Nothing
 
         Catch ex As Exception
+            If document IsNot Nothing Then document.Close()
             Throw ex 'Throw a exception
         End Try
     End Sub

@@ -244,7 +244,7 @@ Public Class RSAEncryption
 
     '-----------------------Legge la chiave privata dal file.-----------------------
     Private Function ReadPrivateKeyFromFile(ByVal sKeyFile As String) As RSACryptoServiceProvider
-        ' Keeps every line that contains neither BEGIN nor END (case-insensitive) and joins them
+        ' Keeps every line that contains neither --BEGIN nor --END (case-insensitive) and joins them
         ' into one Base64 string. Other header lines, such as those of an encrypted PEM, are kept
         ' and make the Base64 decode fail.
         Try
@@ -262,8 +262,8 @@ Public Class RSAEncryption
                 'leggine una riga
                 objRow = LineInput(objReader)
                 'se la riga non contiene la stringa '--BEGIN and/or --END' allora concatenala 
-                If InStr(UCase(objRow), "BEGIN") = 0 And InStr(UCase(objRow), "END") = 0 Then
-                    ' sPem starts as Nothing. If every line holds BEGIN or END, it stays Nothing
+                If InStr(UCase(objRow), "--BEGIN") = 0 And InStr(UCase(objRow), "--END") = 0 Then
+                    ' sPem starts as Nothing. If every line holds --BEGIN or --END, it stays Nothing
                     ' and FromBase64String throws.
                     sPem = sPem + objRow
                 End If
@@ -362,15 +362,17 @@ Public Class RSAEncryption
             Dim objRsa As RSACryptoServiceProvider = New RSACryptoServiceProvider(1024, objCp)
             Dim rsaKeyInfo As RSAParameters = New RSAParameters()
 
-            ' GetIntegerSize has already stripped leading zero bytes from each component.
+            ' GetIntegerSize has already stripped leading zero bytes from each component. D is
+            ' padded back to the modulus length and the others to half of it, as ImportParameters
+            ' requires.
             rsaKeyInfo.Modulus = arByteModulus
             rsaKeyInfo.Exponent = arByteE
-            rsaKeyInfo.D = arByteD
-            rsaKeyInfo.P = arByteP
-            rsaKeyInfo.Q = arByteQ
-            rsaKeyInfo.DP = arByteDP
-            rsaKeyInfo.DQ = arByteDQ
-            rsaKeyInfo.InverseQ = arByteIQ
+            rsaKeyInfo.D = AllineaLunghezza(arByteD, arByteModulus.Length)
+            rsaKeyInfo.P = AllineaLunghezza(arByteP, (arByteModulus.Length + 1) \ 2)
+            rsaKeyInfo.Q = AllineaLunghezza(arByteQ, (arByteModulus.Length + 1) \ 2)
+            rsaKeyInfo.DP = AllineaLunghezza(arByteDP, (arByteModulus.Length + 1) \ 2)
+            rsaKeyInfo.DQ = AllineaLunghezza(arByteDQ, (arByteModulus.Length + 1) \ 2)
+            rsaKeyInfo.InverseQ = AllineaLunghezza(arByteIQ, (arByteModulus.Length + 1) \ 2)
 
             objRsa.ImportParameters(rsaKeyInfo)
 
@@ -469,6 +471,14 @@ Public Class RSAEncryption
             Throw ex
         End Try
     End Sub
+
+    '-----------------------Riporta un componente alla lunghezza richiesta con zeri in testa-----------------------
+    Private Function AllineaLunghezza(ByVal arByte As Byte(), ByVal iLunghezza As Integer) As Byte()
+        If arByte.Length >= iLunghezza Then Return arByte
+        Dim arByteAllineato(iLunghezza - 1) As Byte
+        Array.Copy(arByte, 0, arByteAllineato, iLunghezza - arByte.Length, arByte.Length)
+        Return arByteAllineato
+    End Function
 
     '-----------------------Calcola l'intero in byte-----------------------
     Private Function GetIntegerSize(ByVal binr As BinaryReader) As Integer

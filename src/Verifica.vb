@@ -388,7 +388,7 @@ Module Verifica
             Case 41, 42, 51, 52
                 Select Case posizione
                     Case 19
-                        If Not daVerificare.TrimEnd <> "" Then
+                        If daVerificare.TrimEnd <> "" Then
                             If Not verificaCodiceFiscale(daVerificare, True) Then
                                 Call writeLog("ERR", "M08", "Data non valida " & tipoTracciato & ingresso & " campo 19")
                                 Return True

@@ -19,12 +19,12 @@ Public Class Zip
         Try
             strm = New FileStream(origine, FileMode.Open, FileAccess.Read, FileShare.Read)
             'Creo un buffer di dimensione uguale al file da comprimere
-            ReDim buffer(strm.Length)
+            ReDim buffer(strm.Length - 1)
 
             'Leggo il file da comprimere
             lenght = strm.Read(buffer, 0, buffer.Length)
 
-            fcomp = New FileStream(Destinazione, FileMode.OpenOrCreate, FileAccess.Write)
+            fcomp = New FileStream(Destinazione, FileMode.Create, FileAccess.Write)
 
             'Creo un GzipStream per scrivere il file compresso
 
@@ -85,7 +85,7 @@ Public Class Zip
 
             'Scrivo il file decompresso 
             fdeco = New FileStream(Destinazione, FileMode.Create)
-            fdeco.Write(decompresso.GetBuffer(), 0, total - 1)
+            fdeco.Write(decompresso.GetBuffer(), 0, total)
             fdeco.Flush()
         Catch ex As Exception
             Throw ex

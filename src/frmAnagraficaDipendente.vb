@@ -481,6 +481,8 @@ Public Class frmAnagraficaDipendente
                 ' A new period row is flagged both Nuovo and Modificato.
                 sSQL(i) = sSQL(i) & ",-1,-1"
                 sSQL(i) = sSQL(i) & " FROM DIPENDENTI where cod_fiscale = '" & Apice(txtCodiceFiscale.Text) & "'"
+                ' A known nurse already in this period keeps the one row it has.
+                sSQL(i) = sSQL(i) & " AND id_dipendente NOT IN (SELECT id_dipendente FROM STORICO_DIP WHERE ID_Periodo = " & rifIDPeriodo & ")"
                 '
                 i = i + 1
                 '
@@ -488,6 +490,8 @@ Public Class frmAnagraficaDipendente
                 sSQL(i) = sSQL(i) & " SELECT id_dipendente," & rifIDPeriodo & ",1, "
                 sSQL(i) = sSQL(i) & rifUltimoAnno & "," & rifUltimoMese & ", 1, 0 "
                 sSQL(i) = sSQL(i) & " FROM DIPENDENTI where cod_fiscale = '" & Apice(txtCodiceFiscale.Text) & "'"
+                sSQL(i) = sSQL(i) & " AND id_dipendente NOT IN (SELECT id_Dipendente FROM WCOMP WHERE ID_Periodo = " & rifIDPeriodo & ")"
+                sSQL(i) = sSQL(i) & " AND id_dipendente NOT IN (SELECT id_dipendente FROM STORICO_DIP WHERE ID_Periodo = " & rifIDPeriodo & " AND Attivo = 0)"
                 Call Query_Execute_Trans(sSQL, rifCodAzienda)
 
                 ' The id is read back by tax code because the insert does not return it. Rows(0)
@@ -790,11 +794,11 @@ Public Class frmAnagraficaDipendente
             sSQL = "SELECT * "
             sSQL = sSQL & "FROM STORICO_DIP INNER JOIN DIPENDENTI ON STORICO_DIP.id_Dipendente = DIPENDENTI.id_Dipendente "
             sSQL = sSQL & "WHERE (((STORICO_DIP.ID_Periodo)=" & rifIDPeriodo & ") "
-            ' Records are ordered by a text key made of trimmed surname, then name, then id. For
-            ' example Rossi Anna with id 12 gives "RossiAnna12". Because the comparison is on
-            ' text, "RossiAnna9" sorts after "RossiAnna12".
-            sSQL = sSQL & " AND ((Trim([DIPENDENTI].[Cognome])+Trim([DIPENDENTI].[Nome])+CStr([DIPENDENTI].[id_Dipendente])) < '"
-            sSQL = sSQL & Apice(Trim(txtCognome.Text) & Trim(txtNome.Text)) & pIDDipendente & "')) "
+            ' Records are compared field by field: trimmed surname, then name, then id. For
+            ' example Rossi Anna with id 9 comes before Rossi Anna with id 12, and Rossi Paolo
+            ' before Rossini Anna, as in the ORDER BY.
+            sSQL = sSQL & " AND (Trim([DIPENDENTI].[Cognome]) < '" & Apice(Trim(txtCognome.Text)) & "' OR (Trim([DIPENDENTI].[Cognome]) = '" & Apice(Trim(txtCognome.Text)) & "' "
+            sSQL = sSQL & " AND (Trim([DIPENDENTI].[Nome]) < '" & Apice(Trim(txtNome.Text)) & "' OR (Trim([DIPENDENTI].[Nome]) = '" & Apice(Trim(txtNome.Text)) & "' AND [DIPENDENTI].[id_Dipendente] < " & pIDDipendente & "))))) "
             If fSoloAttivi Then
                 sSQL = sSQL & " AND STORICO_DIP.Attivo = -1 "
             End If
@@ -843,8 +847,8 @@ Public Class frmAnagraficaDipendente
             sSQL = "SELECT * "
             sSQL = sSQL & "FROM STORICO_DIP INNER JOIN DIPENDENTI ON STORICO_DIP.id_Dipendente = DIPENDENTI.id_Dipendente "
             sSQL = sSQL & "WHERE (((STORICO_DIP.ID_Periodo)=" & rifIDPeriodo & ") "
-            sSQL = sSQL & " AND ((Trim([DIPENDENTI].[Cognome])+Trim([DIPENDENTI].[Nome])+CStr([DIPENDENTI].[id_Dipendente])) > '"
-            sSQL = sSQL & Apice(Trim(txtCognome.Text) & Trim(txtNome.Text)) & pIDDipendente & "')) "
+            sSQL = sSQL & " AND (Trim([DIPENDENTI].[Cognome]) > '" & Apice(Trim(txtCognome.Text)) & "' OR (Trim([DIPENDENTI].[Cognome]) = '" & Apice(Trim(txtCognome.Text)) & "' "
+            sSQL = sSQL & " AND (Trim([DIPENDENTI].[Nome]) > '" & Apice(Trim(txtNome.Text)) & "' OR (Trim([DIPENDENTI].[Nome]) = '" & Apice(Trim(txtNome.Text)) & "' AND [DIPENDENTI].[id_Dipendente] > " & pIDDipendente & "))))) "
             If fSoloAttivi Then
                 sSQL = sSQL & " AND STORICO_DIP.Attivo = -1"
             End If

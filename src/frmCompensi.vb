@@ -592,12 +592,14 @@ Public Class frmCompensi
       s += " (storico_dip.id_periodo=" & rifIDPeriodo & " or storico_dip.id_periodo is null)) > 0 "
 
       If bSuccessivo = False Then
-        ' The previous or next worker is found by comparing trimmed surname, name and id
-        ' concatenated into one string with the current worker's. The ordering below uses the same
-        ' fields, and only the first row is used.
-        s += " AND Trim([DIPENDENTI].[Cognome]) + Trim([DIPENDENTI].[Nome]) + CStr([DIPENDENTI].[id_Dipendente]) < '" & Apice(Trim(objCompensi.Rows(0)("Cognome")) & Trim(objCompensi.Rows(0)("Nome")) & CStr(objCompensi.Rows(0)("Dipendenti.ID_Dipendente"))) & "' "
+        ' The previous or next worker is found by comparing trimmed surname, then name, then id
+        ' with the current worker's, field by field. The ordering below uses the same fields, and
+        ' only the first row is used.
+        s += " AND (Trim([DIPENDENTI].[Cognome]) < '" & Apice(Trim(objCompensi.Rows(0)("Cognome"))) & "' OR (Trim([DIPENDENTI].[Cognome]) = '" & Apice(Trim(objCompensi.Rows(0)("Cognome"))) & "' "
+        s += " AND (Trim([DIPENDENTI].[Nome]) < '" & Apice(Trim(objCompensi.Rows(0)("Nome"))) & "' OR (Trim([DIPENDENTI].[Nome]) = '" & Apice(Trim(objCompensi.Rows(0)("Nome"))) & "' AND [DIPENDENTI].[id_Dipendente] < " & objCompensi.Rows(0)("Dipendenti.ID_Dipendente") & ")))) "
       ElseIf bSuccessivo = True Then
-        s += " AND Trim([DIPENDENTI].[Cognome]) + Trim([DIPENDENTI].[Nome]) + CStr([DIPENDENTI].[id_Dipendente]) > '" & Apice(Trim(objCompensi.Rows(0)("Cognome")) & Trim(objCompensi.Rows(0)("Nome")) & CStr(objCompensi.Rows(0)("Dipendenti.ID_Dipendente"))) & "' "
+        s += " AND (Trim([DIPENDENTI].[Cognome]) > '" & Apice(Trim(objCompensi.Rows(0)("Cognome"))) & "' OR (Trim([DIPENDENTI].[Cognome]) = '" & Apice(Trim(objCompensi.Rows(0)("Cognome"))) & "' "
+        s += " AND (Trim([DIPENDENTI].[Nome]) > '" & Apice(Trim(objCompensi.Rows(0)("Nome"))) & "' OR (Trim([DIPENDENTI].[Nome]) = '" & Apice(Trim(objCompensi.Rows(0)("Nome"))) & "' AND [DIPENDENTI].[id_Dipendente] > " & objCompensi.Rows(0)("Dipendenti.ID_Dipendente") & ")))) "
       End If
 
       If bSuccessivo = False Then

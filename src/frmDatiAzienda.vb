@@ -235,9 +235,9 @@ Public Class frmDatiAzienda
                     Return False
                 End If
 
-                ' The file name uses rifTipoRAI as it stands when Controlli runs. cmdSalva_Click
-                ' sets it to "C" only after this check.
-                If File.Exists(GetLocazioneDB() & "dbGarbetro" & txtPosENPAPI_1.Text & "" & rifTipoRAI & ".mdb") Then
+                ' The file name uses "C", the tipoRAI that cmdSalva_Click sets after this check
+                ' and copies the template to.
+                If File.Exists(GetLocazioneDB() & "dbGarbetro" & txtPosENPAPI_1.Text & "" & "C" & ".mdb") Then
                     MessageBox.Show("Il db dell'azienda risulta già presente.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
                 End If

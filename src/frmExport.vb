@@ -2,9 +2,10 @@ Public Class frmExport
 
     Private Sub cmdSelezionaCartella_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelezionaCartella.Click
         Try
+            ' The dialog starts on the folder shown, so on Cancel SelectedPath keeps it and the
+            ' path saved whatever button closed the dialog is that folder.
+            fbd_SelezionaCartella.SelectedPath = txtCartella.Text
             fbd_SelezionaCartella.ShowDialog()
-            ' The path is saved whatever button closed the dialog; on Cancel SelectedPath keeps
-            ' its previous value.
             txtCartella.Text = fbd_SelezionaCartella.SelectedPath
 
             '******************************************************

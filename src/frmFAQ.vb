@@ -167,12 +167,10 @@ Public Class frmFAQ
     End Sub
     Private Sub FAQTrasmissione()
         Try
-            ReDim arrRisposte(0)
+            ReDim arrRisposte(1)
 
             lsbDomande.Items.Add("1. Entratel segnala che il C.F./P.IVA del soggetto è diverso")
-            ' This second row continues the same question text. arrRisposte has only index 0, so
-            ' selecting this row makes the lookup fail, and the Catch in SelectedIndexChanged
-            ' clears the answer box.
+            ' This second row continues the same question text, so index 1 gets the same answer.
             lsbDomande.Items.Add("   dal C.F./P.IVA dall'Azienda")
             arrRisposte(0) = "Nei casi in cui la trasmissione sia effettuata da un soggetto diverso" & vbCrLf
             arrRisposte(0) = arrRisposte(0) & "dall'Azienda, potrebbe capitare di incorrere in una segnalazione       " & vbCrLf
@@ -190,6 +188,7 @@ Public Class frmFAQ
             arrRisposte(0) = arrRisposte(0) & "                                                                       " & vbCrLf
             arrRisposte(0) = arrRisposte(0) & "Per ulteriori informazioni contattate il supporto on-line              " & vbCrLf
             arrRisposte(0) = arrRisposte(0) & "dell'Agenzia delle Entate                                              "
+            arrRisposte(1) = arrRisposte(0)
 
         Catch ex As Exception
             RegistraErrore(rifCodAzienda, Me.Name, "FAQConguaglioContrAgg", Err.Number, Err.Description)

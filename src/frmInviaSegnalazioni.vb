@@ -241,6 +241,10 @@ Public Class frmInviaSegnalazioni
             Catch ex As Exception
                 RegistraErrore(Main.rifCodAzienda, Me.Name, "InviaMail", Err.Number, Err.Description)
                 Return -1
+            Finally
+                ' Disposing the message closes the attachment streams, so the zip is released.
+                oMail.Dispose()
+                SmtpMail.Dispose()
             End Try
 
             Return 1

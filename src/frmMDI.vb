@@ -25,11 +25,11 @@ Public Class frmMDI
 
             If Not res Is Nothing Then
                 If res.ToString <> "" Then
-                    ' Versions are compared as integers after the dots are removed. For example,
-                    ' "1.4.2" gives 142 and "1.5.0" gives 150, so the update notice appears. A
-                    ' part that is not numeric makes CInt throw, which reaches the Catch below and
-                    ' shows the connection message instead.
-                    If CInt(GetAppVersion.Replace(".", "")) < CInt(res.ToString.Replace(".", "")) Then
+                    ' Versions are compared part by part. For example, "1.4.2" is older than
+                    ' "1.5.0" and "02.00.05" than "2.1", so the update notice appears. A part that
+                    ' is not numeric makes Version throw, which reaches the Catch below and shows
+                    ' the connection message instead.
+                    If New Version(GetAppVersion) < New Version(res.ToString) Then
                         Call MessageBox.Show("                       CONTROLLO VERSIONE" & vbLf & vbLf & _
                                              "Nella sezione dedicata al software del sito internet dell'PRIREDOR" & vbLf & _
                                              "è stata rilasciata una nuova versione" & vbLf & _

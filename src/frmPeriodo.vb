@@ -6,7 +6,7 @@ Public Class frmPeriodo
 
 
     ''' <summary>
-    ''' This holds the years found in STORICO_AZ, in query order; lblAnno.Tag is the index of the
+    ''' This holds the years found in STORICO_AZ, in ascending order; lblAnno.Tag is the index of the
     ''' year shown.
     ''' </summary>
     Private iArrAnni() As String
@@ -25,7 +25,7 @@ Public Class frmPeriodo
             Dim StrSql As String
             Dim dt As DataTable
 
-            StrSql = "SELECT Distinct Anno_Rif FROM STORICO_AZ"
+            StrSql = "SELECT Distinct Anno_Rif FROM STORICO_AZ ORDER BY Anno_Rif"
 
             dt = New DataTable
 
@@ -34,7 +34,9 @@ Public Class frmPeriodo
 
             If dt.Rows.Count = 0 Then
                 ' When there are no periods, the array stays unset and lblAnno.Tag is not
-                ' assigned.
+                ' assigned, so both arrows are disabled.
+                Me.cmdAnnoSx.Enabled = False
+                Me.cmdAnnoDx.Enabled = False
                 Exit Sub
             End If
 

@@ -120,10 +120,9 @@ Public Class frmQuadriRedazionali
                             Else
                                 STR = STR & "Non Assicurato" & Space(20 - Len("Non Assicurato"))
                             End If
-                            ' Prefixing "0" turns a null amount into 0 and leaves a number
-                            ' unchanged: "12.5" becomes "012.5", which is 12.5.
-                            STR = STR & Format(CDbl("0" & .Item("Compenso")), "N") & Space(20 - Len(Format(CDbl("0" & .Item("Compenso")), "N")))
-                            STR = STR & Format(CDbl("0" & .Item("Imponibile")), "N") & Space(20 - Len(Format(CDbl("0" & .Item("Imponibile")), "N")))
+                            ' A null amount shows as 0; any other amount, negative too, as it is.
+                            STR = STR & Format(CDbl(If(.IsNull("Compenso"), 0, .Item("Compenso"))), "N") & Space(20 - Len(Format(CDbl(If(.IsNull("Compenso"), 0, .Item("Compenso"))), "N")))
+                            STR = STR & Format(CDbl(If(.IsNull("Imponibile"), 0, .Item("Imponibile"))), "N") & Space(20 - Len(Format(CDbl(If(.IsNull("Imponibile"), 0, .Item("Imponibile"))), "N")))
                             ' The child key is "C_" plus ID_Compenso. It is added under the person
                             ' node created earlier for the current lCod.
                             Call Me.trvDipendenti.Nodes.Item("P_" & lCod).Nodes.Add("C_" & lIDComp, STR, "iconEuro.gif", "iconEuro.gif")

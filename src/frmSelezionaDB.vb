@@ -57,10 +57,13 @@ Public Class frmSelezionaDB
             If xmlDoc.SelectSingleNode("GARBETRO/PercorsoStampePDF").InnerText = "" Then
                 xmlDoc.SelectSingleNode("GARBETRO/PercorsoStampePDF").InnerText = Generic.GetApplicationPath() & "Stampe"
             End If
-            ' Saved before the check, so a rejected choice is still written to the file.
+            ' Saved before the check, which reads the file; a rejected choice is then undone and
+            ' the earlier file written back.
+            Dim sIniPrecedente As String = File.ReadAllText(Generic.GetApplicationPath() & "IniGarbetro.xml")
             xmlDoc.Save(Generic.GetApplicationPath() & "IniGarbetro.xml")
 
             If Generic.IsInvalidDbRegistro() Then
+                File.WriteAllText(Generic.GetApplicationPath() & "IniGarbetro.xml", sIniPrecedente)
                 MessageBox.Show("DB di registro selezionato non valido.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else
                 Me.Close()

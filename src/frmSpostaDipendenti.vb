@@ -290,6 +290,7 @@ Public Class frmSpostaDipendenti
             lblPeriodoDestinazione.Tag = dt.Rows(0).Item("ID_Periodo")
 
         Catch ex As Exception
+            Me.lblPeriodoDestinazione.Text = ""
             Call Generic.RegistraErrore(rifCodAzienda, Me.Name, "cbbAziende_SelectedIndexChanged", Err.Number, Err.Description)
 
             MessageBox.Show("Si è verificato un errore interno. Contattare il supporto GARBETRO.", "GARBETRO", _

@@ -310,10 +310,9 @@ Public Class frmStampe
 
                             stbHtml.Append("<tr>")
                             stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 10'><b>" & .Item("Periodo") & "</b></td>")
-                            ' Prefixing "0" makes an empty value read as zero: "" becomes "0" and
-                            ' "150" becomes "0150". CDbl parses both under the current culture.
-                            stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 10'>" & Format(CDbl("0" & .Item("Compenso")), "N") & "</td>")
-                            stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 10'>" & Format(CDbl("0" & .Item("Imponibile")), "N") & "</td>")
+                            ' A null amount shows as 0; any other amount, negative too, as it is.
+                            stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 10'>" & Format(CDbl(If(.IsNull("Compenso"), 0, .Item("Compenso"))), "N") & "</td>")
+                            stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 10'>" & Format(CDbl(If(.IsNull("Imponibile"), 0, .Item("Imponibile"))), "N") & "</td>")
                             stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 10'>" & Format(.Item("AliG"), "N") & "</td>")
                             stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 10'>" & Format(.Item("AliA"), "N") & "</td>")
                             stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 10'>" & Format(.Item("AliAggG"), "N") & "</td>")
@@ -799,7 +798,7 @@ Public Class frmStampe
 
             ' inserimento periodo
             stbHtml.Append("<tr>")
-            stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 12'><i>" & sPeriodoStampa & "</b>")
+            stbHtml.Append("<td style='text-align: center; font-family: Arial; font-size: 12'><i>" & sPeriodoStampa & "</i>")
             stbHtml.Append("</td>")
             stbHtml.Append("</tr>")
 

@@ -593,10 +593,10 @@ Public Class frmTotaliStampe
                 ' "C:\out\ABCDARC.DMI", Cartella "C:\out\" and the final name "ABC.dmi".
                 sr = New System.IO.StreamWriter(rifFileExport & "GARBETRO.DMI")
 
-                Call EsportaGS()
+                If EsportaGS() = 0 Then bOkEsporta = False
 
-                ' After a failed character check the partial plain file is closed and left
-                ' unencrypted.
+                ' After a failed character check or an error in EsportaGS the partial plain file
+                ' is closed and left unencrypted.
                 If bOkEsporta = False Then
                     sr.Close()
 
@@ -1447,7 +1447,8 @@ Public Class frmTotaliStampe
 
         Catch ex As Exception
             RegistraErrore(rifCodAzienda, Me.Name, "PreparaTotaliGS", Err.Number, Err.Description)
-            MessageBox.Show("Si è verificato un errore interno. Contattare il supporto GARBETRO.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ' The callers show the error and stop: nothing is written from a partial WRDip.
+            Throw
 
         End Try
 
@@ -1497,6 +1498,7 @@ Public Class frmTotaliStampe
         Catch ex As Exception
             RegistraErrore(rifCodAzienda, Me.Name, "Scrivi", Err.Number, Err.Description)
             MessageBox.Show("Si è verificato un errore interno. Contattare il supporto GARBETRO.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Scrivi = False
 
         End Try
     End Function

@@ -59,6 +59,23 @@ Public Class DatabaseTests
             Assert.Equal("0001|03|2024|C", String.Join("|", reg("CodAzienda"), reg("UltimoMese"), reg("UltimoAnno"), reg("tipoRAI")))
             ' l'archivio si riapre: stessa versione del programma
             Assert.False(Generic.IsInvalidDbAzienda("0001"))
+
+            ' un archivio 0002 già nella cartella, senza riga nel registro: non è toccato
+            File.Copy(Generic.GetApplicationPath() & "Template\dbGarbetroBase.mdb", Generic.GetLocazioneDB() & "dbGarbetro0002C.mdb")
+            Main.rifTipoRAI = ""
+            m.Testi.Clear()
+            frm = New frmDatiAzienda
+            frm.ShowForm()
+            frm.txtMese.Text = "3"
+            frm.txtAnno.Text = "2024"
+            frm.txtPosENPAPI_1.Text = "0002"
+            frm.txtPartitaIVA.Text = "12345678903"
+            frm.txtRagSoc1.Text = "Studio Bianchi"
+            frm.txtIndirizzo.Text = "Via Roma 2"
+            Archivio.Clicca(frm, "cmdSalva_Click")
+            Assert.Equal({"Il db dell'azienda risulta già presente."}, m.Testi)
+            frm.Close()
+            Assert.True(File.Exists(Generic.GetLocazioneDB() & "dbGarbetro0002C.mdb"))
         End Using
     End Sub
 
@@ -160,6 +177,11 @@ Public Class DatabaseTests
                 Assert.Equal(dtT.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).OrderBy(Function(s) s),
                              dtA.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).OrderBy(Function(s) s))
             Next
+            ' senza il file del template, il template non è valido
+            Assert.False(Generic.IsInvalidTemplate())
+            File.Delete(Generic.GetApplicationPath() & "Template\dbGarbetroBase.mdb")
+            Assert.True(Generic.IsInvalidTemplate())
+            Assert.Equal("File 'dbGarbetroBase.mdb' non trovato", m.Testi.Last)
         End Using
     End Sub
 
@@ -168,21 +190,45 @@ Public Class DatabaseTests
         Using m As New Messaggi
             Archivio.Prepara()
             Azienda("NAVI")
-            For Each s As String In {"'R', 'Rossi', 'Mario'", "'B', 'Bianchi', 'Anna'", "'D', 'de Luca', 'Carlo'"}
+            For Each s As String In {"'R', 'Rossi', 'Mario'", "'B', 'Bianchi', 'Anna'", "'D', 'de Luca', 'Carlo'", "'Z', 'Ross', 'Zeno'"}
                 Esegui("INSERT INTO DIPENDENTI (Cod_fiscale, Cognome, Nome) VALUES (" & s & ")")
             Next
             Esegui("INSERT INTO STORICO_DIP (ID_Dipendente, ID_Periodo, Attivo) SELECT id_Dipendente, " & Main.rifIDPeriodo & ", -1 FROM DIPENDENTI")
             Dim frm As New frmAnagraficaDipendente
             frm.ShowForm(2, False)
             Assert.Equal("Bianchi", frm.txtCognome.Text)
-            ' ordine per nome senza distinguere maiuscole, come Jet: Bianchi, de Luca, Rossi
+            ' ordine per cognome, nome e id senza distinguere maiuscole, come Jet: Bianchi, de Luca, Ross, Rossi
             Archivio.Clicca(frm, "cmdSuccessivo_Click")
             Assert.Equal("de Luca", frm.txtCognome.Text)
+            Archivio.Clicca(frm, "cmdSuccessivo_Click")
+            Assert.Equal("Ross", frm.txtCognome.Text)
             Archivio.Clicca(frm, "cmdSuccessivo_Click")
             Assert.Equal("Rossi", frm.txtCognome.Text)
             Archivio.Clicca(frm, "cmdPrecedente_Click")
-            Assert.Equal("de Luca", frm.txtCognome.Text)
+            Assert.Equal("Ross", frm.txtCognome.Text)
             Assert.Empty(m.Testi)
+
+            ' Nuovo + Salva: un infermiere nuovo ha una riga nel periodo e un compenso; salvato di
+            ' nuovo come nuovo, lo stesso codice fiscale non raddoppia le righe
+            For giro As Integer = 1 To 2
+                Archivio.Clicca(frm, "cmdNuovo_Click")
+                frm.txtCodiceFiscale.Text = "BNCMRA90C65H501Z"
+                frm.txtCognome.Text = "Bianchi"
+                frm.txtNome.Text = "Maria"
+                frm.meDataNascita.Text = "25/03/1990"
+                frm.txtSesso.Text = "F"
+                frm.txtLuogo.Text = "Roma"
+                frm.txtProvNascita.Text = "RM"
+                frm.txtIndirizzo.Text = "Via Napoli 3"
+                frm.txtCap.Text = "00185"
+                frm.txtLocResidenza.Text = "Roma"
+                frm.txtProvResidenza.Text = "RM"
+                frm.txtNazione.Text = "Italia"
+                Archivio.Clicca(frm, "cmdSalva_Click")
+                Assert.Equal("Operazione effettuata correttamente", m.Testi.Last)
+                Assert.Equal(1, Conta("SELECT * FROM STORICO_DIP, DIPENDENTI WHERE STORICO_DIP.ID_Dipendente = DIPENDENTI.ID_Dipendente AND Cod_fiscale = 'BNCMRA90C65H501Z' AND ID_Periodo = " & Main.rifIDPeriodo))
+                Assert.Equal(1, Conta("SELECT * FROM WCOMP, DIPENDENTI WHERE WCOMP.ID_Dipendente = DIPENDENTI.ID_Dipendente AND Cod_fiscale = 'BNCMRA90C65H501Z' AND ID_Periodo = " & Main.rifIDPeriodo))
+            Next
             frm.Close()
         End Using
     End Sub
@@ -206,6 +252,9 @@ Public Class DatabaseTests
                 ManageDB.CopyData(conGrp, conRIF, "select 2 as ID_Dipendente, 1 as ID_Periodo, attivo, nuovo, modificato, cessato from storico_dip", "select * from storico_dip")
                 ManageDB.CopyData(conGrp, conRIF, "SELECT 2 as ID_Dipendente, 1 as ID_Periodo, 1 as riga, Cod_Qualifica, flAssicurato, Cod_ARP, 2024 as Anno_Comp, 4 as Mese_Comp FROM WCOMP",
                                   "SELECT id_Dipendente, ID_Periodo, Riga, Cod_Qualifica, flAssicurato, Cod_ARP, Anno_Comp, Mese_Comp FROM WCOMP")
+                ' una copia che non riesce registra l'errore con la query d'origine
+                Assert.ThrowsAny(Of Exception)(Sub() ManageDB.CopyData(conGrp, conRIF, "select * from dipendenti", "select * from manca"))
+                Assert.EndsWith(" - select * from dipendenti", Leggi("SELECT Desc_Errore FROM ERRORI WHERE Descr_Evento = 'CopyData'", "").Rows(0)(0))
             Finally
                 conGrp.Close()
                 conRIF.Close()
@@ -276,6 +325,7 @@ Public Class DatabaseTests
             Azienda("COMP")
             Esegui("INSERT INTO DIPENDENTI (Cod_fiscale, Cognome, Nome) VALUES ('B', 'Bianchi', 'Anna')")
             Esegui("INSERT INTO DIPENDENTI (Cod_fiscale, Cognome, Nome) VALUES ('R', 'Rossi', 'Mario')")
+            Esegui("INSERT INTO DIPENDENTI (Cod_fiscale, Cognome, Nome) VALUES ('Z', 'Ross', 'Zeno')")
             Esegui("INSERT INTO STORICO_DIP (ID_Dipendente, ID_Periodo, Attivo) SELECT id_Dipendente, " & Main.rifIDPeriodo & ", -1 FROM DIPENDENTI")
 
             ' Elenco Infermieri: una prima riga di compenso per chi non ne ha
@@ -283,12 +333,22 @@ Public Class DatabaseTests
             Invoca(frmM, "CreaRigheCompenso")
             frmM.Dispose()
             Assert.Empty(m.Testi)
-            Assert.Equal(2, Conta("SELECT * FROM WCOMP WHERE Riga = 1 AND flAssicurato = 0 AND Anno_Comp = 2024 AND Mese_Comp = 3"))
+            Assert.Equal(3, Conta("SELECT * FROM WCOMP WHERE Riga = 1 AND flAssicurato = 0 AND Anno_Comp = 2024 AND Mese_Comp = 3"))
+            ' un compenso di rettifica, negativo, compare nell'elenco
+            Esegui("UPDATE WCOMP SET Compenso = -100, Imponibile = -80 WHERE id_Dipendente = 3")
+            Dim frmQ As New frmQuadriRedazionali
+            frmQ.LoadParasubordinati()
+            Assert.Contains("-100,00", frmQ.trvDipendenti.Nodes("P_3").Nodes(0).Text)
+            frmQ.Dispose()
+            Assert.Empty(m.Testi)
 
-            ' Compensi: passato all'infermiere successivo, Annulla ricarica quello, non il primo
+            ' Compensi: passato all'infermiere successivo (per cognome, nome e id), Annulla ricarica
+            ' quello, non il primo
             Dim frm As New frmCompensi
             frm.ShowForm(1, 1)
             Assert.Equal("Bianchi Anna", frm.lblNomeGiornalista.Text)
+            Archivio.Clicca(frm, "cmdDipSucc_Click")
+            Assert.Equal("Ross Zeno", frm.lblNomeGiornalista.Text)
             Archivio.Clicca(frm, "cmdDipSucc_Click")
             Assert.Equal("Rossi Mario", frm.lblNomeGiornalista.Text)
             Archivio.Clicca(frm, "cmdAnnulla_Click")

@@ -29,6 +29,18 @@ Public Class EsportaTests
         If Directory.Exists(sCartella) Then Directory.Delete(sCartella, True)
         Directory.CreateDirectory(sCartella)
 
+        ' in frmExport la scelta della cartella annullata lascia quella caricata, anche nell'ini
+        Using m As New Messaggi
+            Dim frmCartella As New frmExport
+            Archivio.Clicca(frmCartella, "frmExport_Load")
+            Dim sCaricata As String = frmCartella.txtCartella.Text
+            Archivio.Clicca(frmCartella, "cmdSelezionaCartella_Click")
+            Assert.Equal(sCaricata, frmCartella.txtCartella.Text)
+            Assert.Equal(sCaricata, Generic.GetPercorsoExport())
+            frmCartella.Dispose()
+            Assert.Empty(m.Testi)
+        End Using
+
         ' Esporta, e in frmExport nome e cartella, poi Avvia; la seconda volta, con lo stesso nome,
         ' si chiede di sovrascrivere e la risposta è Sì
         Dim frm As New frmTotaliStampe
@@ -72,10 +84,46 @@ Public Class EsportaTests
         frm2.sr = New StreamWriter(sChiaro)
         Assert.Equal(1, GetType(frmTotaliStampe).GetMethod("EsportaGS", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm2, Nothing))
         frm2.sr.Close()
+        ' il .tar, scritto su un file più lungo, ha solo il gzip dei byte del file, e Decomprimi li rende
+        File.WriteAllBytes(sChiaro & ".tar", New Byte(100000) {})
         Call New Zip().Comprimi(sChiaro, sChiaro & ".tar")
         Assert.Equal(CInt(Math.Ceiling(New FileInfo(sChiaro & ".tar").Length / 117)), nBlocchi)
+        Dim decompresso As New MemoryStream
+        Using gz As New Compression.GZipStream(File.OpenRead(sChiaro & ".tar"), Compression.CompressionMode.Decompress)
+            gz.CopyTo(decompresso)
+        End Using
+        Assert.Equal(File.ReadAllBytes(sChiaro), decompresso.ToArray)
+        Call New Zip().Decomprimi(sChiaro & ".tar", sChiaro & ".2")
+        Assert.Equal(File.ReadAllBytes(sChiaro), File.ReadAllBytes(sChiaro & ".2"))
         frm.Dispose()
         frm2.Dispose()
+    End Sub
+
+    ' Chiave privata PEM di prova, a 1024 bit: la riga "AoGA...vhenDvgj..." ha "enD" nel Base64
+    Private Const sChiavePem As String =
+        "-----BEGIN RSA PRIVATE KEY-----" & vbLf &
+        "MIICXAIBAAKBgQC8RLgv/yQ69D+DMqhm1jxda93XywNieviBLPxCcIIvsWozWi7U" & vbLf &
+        "oqoax/encLTTbxlq83EJE8+fLvex1zcs0RdBWuZWzJcVlrh3roSsz4LgRCJ6OWm9" & vbLf &
+        "1V7Kpe9PcpqGySRlWzDYDRzjQdSds3bZTiFDOowTKC1F0qVxzPQTXIGYFQIDAQAB" & vbLf &
+        "AoGAMVPD+ndb88JY/bQBIWiSSlvftRFw4pWblKTHt1SpF3vhenDvgjDYZsnr3kgO" & vbLf &
+        "aLNcMoR0Ik+5f1ib91GPGEP0VmxgfmQe0NCOMdTPxl2ddRzL9YPm27/qGg4hh4pT" & vbLf &
+        "efUbGigmH/dFSKRjd1DMg9T4RrMpo1120Zlt+5HAPjpbdAECQQD4gYBoBgf347B7" & vbLf &
+        "/vYMG0zGpMF61c1/ojMRGctcjMqvw38zXqGIDggqZ8H6W6XwoR9CCcbAJ/t3fCAp" & vbLf &
+        "Ptny0hkVAkEAwfItSZQYd/Lfkr/9cLzUPE76TP8jgWgtuZsA65ArCsv4dbsK+uEG" & vbLf &
+        "/PILJOorwSZVoCdvnplotPLi/WrUUmNDAQJBAKPtyabVU6xSprklF2olGCBxzrAZ" & vbLf &
+        "GdZ4SPee7GfA+HO5os9gPW5i00Al8fAVRQHXR6doi5N2zIuldhG/REbKEYECQG0w" & vbLf &
+        "Co8B8USWV4gmzmhJ5rKNRB1VBog0Ponf2gTEhXbunlKpmuTjCywcmGmP7FIxYsNn" & vbLf &
+        "cE+5zlkQ5PoGysIXYAECQEOpS9L3ByIxzN9DkqmbYTL5sOV2oiPLYkN48pt/9N3J" & vbLf &
+        "bcyF++2pQU22LNR7QhW2kiXthODKojWFabx/p1k66T8=" & vbLf &
+        "-----END RSA PRIVATE KEY-----" & vbLf
+
+    <Fact>
+    Public Sub DecryptBinary_ChiavePemConEndNelBase64()
+        Dim sPem As String = Path.Combine(Path.GetTempPath(), "EsportaTests.pem")
+        File.WriteAllText(sPem, sChiavePem)
+        ' "GARBETRO prova" cifrato con la chiave pubblica della stessa coppia (PKCS#1 v1.5)
+        Dim sCifrato As String = "XYNR/gXZce9yYDKqs1k6EHW9v/gX3NNFx+qQeKbnBXTAjKAofR0tD/vNOtfHSgpqrZ0+Ipl4kPztn/H04Q522tJkxDeF3+Nn37oj/5XwGT1/6d5YuAN4gHz+mpL5R0v5GoSNs5J8AvF2xHtwt7AoTJc9N22Njo+7eULucZk3KLk="
+        Assert.Equal("GARBETRO prova", Text.Encoding.ASCII.GetString(New RSAEncryption().DecryptBinary(sCifrato, sPem, 1024)))
     End Sub
 
 End Class

@@ -75,6 +75,11 @@ Public Class ImportaTests
         Assert.False(GARBETRO.VerificaHelpers.verificaCodiceFiscale("RSSMRA85T10A562T", False))
         Assert.True(GARBETRO.VerificaHelpers.verificaCodiceFiscale("01234567897", True))
         Assert.False(GARBETRO.VerificaHelpers.verificaCodiceFiscale("01234567897", False))
+
+        ' campo 19 dei record 41: vuoto va bene, pieno si controlla
+        Assert.False(GARBETRO.Verifica.verificaCodFisAfiraz(41, 19, Space(16)))
+        Assert.False(GARBETRO.Verifica.verificaCodFisAfiraz(41, 19, CF1))
+        Assert.True(GARBETRO.Verifica.verificaCodFisAfiraz(41, 19, "RSSMRA85T10A562T"))
     End Sub
 
 End Class

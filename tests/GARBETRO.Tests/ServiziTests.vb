@@ -11,12 +11,22 @@ Public Class ServiziTests
         ' Il provider VB di Mono compila il proxy con "vbnc" dal PATH (stubs/vbnc)
         Environment.SetEnvironmentVariable("PATH", Path.Combine(Radice(), "stubs") & ":" & Environment.GetEnvironmentVariable("PATH"))
         Dim iPorta As Integer
-        Dim p As Process = AvviaStandIn("VersionService", "07.08.09", iPorta)
+        Dim p As Process = AvviaStandIn("VersionService", "2.1", iPorta)
         Try
             Dim res As Object = InvokeWebService.CallWebService("http://127.0.0.1:" & iPorta & "/UltimaVersioneGARBETRO.asmx", "UltimaVersioneGARBETRO", "GetLatestVersion", Nothing, "", "")
-            Assert.Equal("07.08.09", res)
+            Assert.Equal("2.1", res)
+            ' all'avvio: 2.1 è più nuova di 02.00.05, parte per parte
+            Archivio.Prepara()
+            Global.GARBETRO.My.MySettings.Default.Item("VersionServiceUrl") = "http://127.0.0.1:" & iPorta & "/UltimaVersioneGARBETRO.asmx"
+            Using m As New Messaggi
+                Archivio.Clicca(Global.GARBETRO.My.MyProject.Forms.frmMDI, "frmMDI_Load")
+                Assert.Contains("è stata rilasciata una nuova versione", m.Testi.Single)
+            End Using
         Finally
             p.Kill()
+            For Each frm As Form In Application.OpenForms.OfType(Of frmElencoAziende).ToList
+                frm.Close()
+            Next
         End Try
     End Sub
 
@@ -72,6 +82,21 @@ Public Class ServiziTests
                 Next
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZipFolder_SottocartelleUnaVoltaConNomiRelativi()
+        Dim sBase As String = Path.Combine(Path.GetTempPath(), "ZipTests")
+        If Directory.Exists(sBase) Then Directory.Delete(sBase, True)
+        For Each sFile As String In {"Dati/a.txt", "Dati/Uno/b.txt", "Dati/Due/c.txt", "Dati/Due/Tre/d.txt"}
+            Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(sBase, sFile)))
+            File.WriteAllText(Path.Combine(sBase, sFile), sFile)
+        Next
+        Generic.ZipFolder(Path.Combine(sBase, "Dati"), sBase & "\", "Dati", True)
+        Dim zip As New ZipArchive(File.OpenRead(Path.Combine(sBase, "Dati.zip")))
+        Dim voci = zip.Entries.Select(Function(x) x.FullName.Replace("\", "/")).OrderBy(Function(s) s).ToList
+        Assert.Equal({"dati/a.txt", "dati/due", "dati/due/c.txt", "dati/due/tre", "dati/due/tre/d.txt", "dati/uno", "dati/uno/b.txt"}, voci)
+        zip.Dispose()
     End Sub
 
     Private Shared Function Radice() As String
