@@ -2,8 +2,8 @@ Public Class frmExport
 
     Private Sub cmdSelezionaCartella_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelezionaCartella.Click
         Try
-            ' The dialog starts on the folder shown, so on Cancel SelectedPath keeps it and the
-            ' path saved whatever button closed the dialog is that folder.
+            ' The dialog starts on the folder shown, so on Cancel SelectedPath keeps that folder;
+            ' the path is saved whatever button closed the dialog.
             fbd_SelezionaCartella.SelectedPath = txtCartella.Text
             fbd_SelezionaCartella.ShowDialog()
             txtCartella.Text = fbd_SelezionaCartella.SelectedPath
