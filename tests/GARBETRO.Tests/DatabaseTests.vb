@@ -35,18 +35,23 @@ Public Class DatabaseTests
     Public Sub NuovaAzienda_CopiaDelTemplate()
         Using m As New Messaggi
             Archivio.Prepara()
-            Main.rifTipoRAI = ""
-            Dim frm As New frmDatiAzienda
-            frm.ShowForm()
-            frm.txtMese.Text = "3"
-            frm.txtAnno.Text = "2024"
-            frm.txtPosENPAPI_1.Text = "0001"
-            frm.txtPartitaIVA.Text = "12345678903"
-            frm.txtRagSoc1.Text = "Studio Rossi"
-            frm.txtIndirizzo.Text = "Via Roma 1"
-            Archivio.Clicca(frm, "cmdSalva_Click")
+            ' Nuova: periodo 03/2024, codice, partita IVA, nome e indirizzo, poi Salva
+            Dim nuova = Sub(sCod As String, sNome As String)
+                            Main.rifTipoRAI = ""
+                            m.Testi.Clear()
+                            Dim frm As New frmDatiAzienda
+                            frm.ShowForm()
+                            frm.txtMese.Text = "3"
+                            frm.txtAnno.Text = "2024"
+                            frm.txtPosENPAPI_1.Text = sCod
+                            frm.txtPartitaIVA.Text = "12345678903"
+                            frm.txtRagSoc1.Text = sNome
+                            frm.txtIndirizzo.Text = "Via Roma 1"
+                            Archivio.Clicca(frm, "cmdSalva_Click")
+                            frm.Close()
+                        End Sub
+            nuova("0001", "Studio Rossi")
             Assert.Equal({"Operazione effettuata correttamente"}, m.Testi)
-            frm.Close()
 
             Dim az As DataRow = Leggi("SELECT * FROM AZIENDA", "0001").Rows(0)
             Assert.Equal("0001", az("Cod_Azienda"))
@@ -62,19 +67,8 @@ Public Class DatabaseTests
 
             ' un archivio 0002 già nella cartella, senza riga nel registro: non è toccato
             File.Copy(Generic.GetApplicationPath() & "Template\dbGarbetroBase.mdb", Generic.GetLocazioneDB() & "dbGarbetro0002C.mdb")
-            Main.rifTipoRAI = ""
-            m.Testi.Clear()
-            frm = New frmDatiAzienda
-            frm.ShowForm()
-            frm.txtMese.Text = "3"
-            frm.txtAnno.Text = "2024"
-            frm.txtPosENPAPI_1.Text = "0002"
-            frm.txtPartitaIVA.Text = "12345678903"
-            frm.txtRagSoc1.Text = "Studio Bianchi"
-            frm.txtIndirizzo.Text = "Via Roma 2"
-            Archivio.Clicca(frm, "cmdSalva_Click")
+            nuova("0002", "Studio Bianchi")
             Assert.Equal({"Il db dell'azienda risulta già presente."}, m.Testi)
-            frm.Close()
             Assert.True(File.Exists(Generic.GetLocazioneDB() & "dbGarbetro0002C.mdb"))
         End Using
     End Sub
