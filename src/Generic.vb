@@ -185,7 +185,6 @@ Public Class Generic
             ' Months 1 to 14 are accepted. DateSerial turns 13 and 14 into January and February of
             ' the following year, so the checks below use that shifted date.
             If CInt(pMese) < 1 Or CInt(pMese) > 14 Then
-                MsgBox("Mese non valido !")
                 MessageBox.Show("Mese non valido !", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
@@ -584,7 +583,8 @@ Public Class Generic
             Dim crc As New ICSharpCode.SharpZipLib.Checksums.Crc32
             If name = "" Then
                 name = New DirectoryInfo(path).Name
-            ElseIf Right(name, 4) <> ".zip" Then
+            End If
+            If Right(name, 4) <> ".zip" Then
                 name += ".zip"
             End If
             If Directory.Exists(path2Save) = False Then

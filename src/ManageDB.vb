@@ -253,7 +253,8 @@ Public Class ManageDB
             End If
 
             ' iRet still indexes the statement that failed, so the log records which one it was.
-            RegistraErrore(rifCodAzienda, "ManageDB", "Query_Execute_Trans", [Err].Number, [Err].Description + " - " + sSql(iRet))
+            ' After the loop (a failed commit) it is past the end, and no statement is logged.
+            RegistraErrore(rifCodAzienda, "ManageDB", "Query_Execute_Trans", [Err].Number, [Err].Description + " - " + If(iRet < sSql.Length, sSql(iRet), ""))
 
             Throw ex
 
@@ -309,7 +310,7 @@ Public Class ManageDB
                 MyConn.Close()
             End If
 
-            RegistraErrore(rifCodAzienda, "ManageDB", "Query_Execute_Trans_MDBPeriodo", [Err].Number, [Err].Description + " - " + sSql(iRet))
+            RegistraErrore(rifCodAzienda, "ManageDB", "Query_Execute_Trans_MDBPeriodo", [Err].Number, [Err].Description + " - " + If(iRet < sSql.Length, sSql(iRet), ""))
 
             Throw ex
 
@@ -448,7 +449,7 @@ Public Class ManageDB
         Catch ex As Exception
             If MyTrans IsNot Nothing Then MyTrans.Rollback()
 
-            RegistraErrore(rifCodAzienda, "ManageDB", "Connection_Execute_Trans", [Err].Number, [Err].Description + " - " + sSql(iRet))
+            RegistraErrore(rifCodAzienda, "ManageDB", "Connection_Execute_Trans", [Err].Number, [Err].Description + " - " + If(iRet < sSql.Length, sSql(iRet), ""))
 
             Throw ex
 

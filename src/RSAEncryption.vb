@@ -177,7 +177,7 @@ Public Class RSAEncryption
             Dim objListOfDecryptedBytes As ArrayList
             Dim objRsa As New RSACryptoServiceProvider()
 
-            ' The provider built above is discarded. If the key file cannot be parsed, this is
+            ' The provider built above is discarded. If the key header is not recognised, this is
             ' Nothing and the first Decrypt call throws.
             objRsa = ReadPrivateKeyFromFile(strPrivateKey)
 
@@ -286,7 +286,7 @@ Public Class RSAEncryption
     Private Function DecodePrivateKey(ByVal privkey As Byte()) As RSACryptoServiceProvider
         ' Parses a DER PKCS#1 RSAPrivateKey: a SEQUENCE, the version INTEGER 0, then eight
         ' INTEGERs in the order n, e, d, p, q, dp, dq, qinv. Returns Nothing on an unexpected
-        ' header or any exception.
+        ' header; any exception is rethrown.
         Dim ms As MemoryStream = New MemoryStream(privkey)
         Dim objBinaryReader = New BinaryReader(ms)
         Dim iByte As Byte = New Byte()
@@ -379,7 +379,7 @@ Public Class RSAEncryption
             Return objRsa
 
         Catch eError As Exception
-            Return Nothing
+            Throw eError
         Finally
             objBinaryReader.Close()
         End Try
@@ -429,10 +429,13 @@ Public Class RSAEncryption
                 Dim sBase64Text As String
 
                 iFile = FreeFile()
+                ' The header is cut before the file is opened, so a short one throws with no file
+                ' left open.
+                If sFirstLine <> "" Then sFirstLine = sFirstLine.Substring(0, iLineLenght)
                 FileOpen(iFile, sNomeFile, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
 
                 'Scrivi l'intestazione
-                If sFirstLine <> "" Then PrintLine(iFile, sFirstLine.Substring(0, iLineLenght))
+                If sFirstLine <> "" Then PrintLine(iFile, sFirstLine)
 
 
                 ' Each line is one space plus iLineLenght - 1 Base64 characters, so every line is
@@ -461,11 +464,14 @@ Public Class RSAEncryption
 
                 'Create an encrypted file
                 fsCripteredFile = File.Create(sNomeFile)
-                objBinaryWriter = New BinaryWriter(fsCripteredFile)
+                Try
+                    objBinaryWriter = New BinaryWriter(fsCripteredFile)
 
-                objBinaryWriter.Write(arResultByte)
-                objBinaryWriter.Close()
-                fsCripteredFile.Close()
+                    objBinaryWriter.Write(arResultByte)
+                    objBinaryWriter.Close()
+                Finally
+                    fsCripteredFile.Close()
+                End Try
             End If
         Catch ex As Exception
             Throw ex

@@ -852,7 +852,7 @@ Public Class frmAnagraficaDipendente
             If fSoloAttivi Then
                 sSQL = sSQL & " AND STORICO_DIP.Attivo = -1"
             End If
-            sSQL = sSQL & " ORDER BY DIPENDENTI.Cognome, DIPENDENTI.Nome;"
+            sSQL = sSQL & " ORDER BY DIPENDENTI.Cognome, DIPENDENTI.Nome, STORICO_DIP.id_dipendente;"
             Call Query_Select(sSQL, rifCodAzienda, dTab)
             If dTab.Rows.Count > 0 Then
                 Call ShowForm(dTab.Rows(0).Item("DIPENDENTI.id_dipendente"), fSoloAttivi)

@@ -346,9 +346,10 @@ Public Class frmCompensi
       End If
 
       Dim objTab2 As New DataTable
-      ' Takes the row with the highest Anno_Rif among those from the year before payment onward.
-      ' For example, a payment in 2022 with rows 2021 to 2023 uses the 2023 ceiling.
+      ' Takes the payment year's ceiling, or the year before's when that year has no row yet.
+      ' For example, a payment in 2022 with rows 2021 to 2023 uses the 2022 ceiling.
       s = "SELECT vMax FROM TabWMax WHERE Anno_Rif >= " & CInt(cbbAnnoPagamento.SelectedItem) - 1
+      s += " AND Anno_Rif <= " & CInt(cbbAnnoPagamento.SelectedItem)
       s += " order by Anno_Rif desc"
 
       ManageDB.Query_Select(s, rifCodAzienda, objTab2)

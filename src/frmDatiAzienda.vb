@@ -158,6 +158,13 @@ Public Class frmDatiAzienda
                 Return False
             End If
 
+            ' The month must be 1 to 12, as txtMese_LostFocus says; the key filter allows only digits.
+            If CInt(txtMese.Text) < 1 Or CInt(txtMese.Text) > 12 Then
+                MessageBox.Show("Mese errato.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                txtMese.Focus()
+                Return False
+            End If
+
             If RTrim(txtAnno.Text) = "" Then
                 MessageBox.Show("Valorizzare l'anno.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 txtAnno.Focus()

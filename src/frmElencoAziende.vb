@@ -288,7 +288,8 @@ Public Class frmElencoAziende
 
     Private Sub cmdAggiungi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAggiungi.Click
         objOpenFile.Filter = "Access file (*.mdb)|*.mdb"
-        objOpenFile.ShowDialog()
+        ' A cancelled dialog keeps the name chosen before, so it adds nothing.
+        If objOpenFile.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         If objOpenFile.FileName = "" Then Exit Sub
 
         Dim nuovoDB As Boolean
@@ -390,18 +391,19 @@ Public Class frmElencoAziende
                     Dim strQuery As String
                     strQuery = "DELETE * FROM AZIENDE WHERE CodAzienda='" & Replace(lstElencoAziende.SelectedItems(0).Text, "'", "''") & "'"
                     strQuery &= " AND TipoRAI = '" & Replace(lstElencoAziende.Items(lstElencoAziende.SelectedIndices(0)).SubItems(3).Text, "'", "''") & "'"
-                    ' The register row is deleted first, then the backup runs, then the file is
-                    ' deleted. A failed backup is only logged, and the file delete below still
-                    ' runs.
-                    ManageDB.Query_Execute(strQuery, "", True)
+                    ' The backup runs first, then the register row and the file are deleted. A
+                    ' failed backup is logged and, while the file is there, stops the deletion:
+                    ' row and file stay. A file that is already missing has nothing to back up.
                     Try
                         ' The file name is rebuilt from the selected list item. This works only
-                        ' because LoadAziende has not run yet, so the deleted register row is
-                        ' still shown and selected.
+                        ' because LoadAziende has not run yet, so the register row, even once
+                        ' deleted, is still shown and selected.
                         Generic.BackupMDB(GetLocazioneDB() & "dbGarbetro" & lstElencoAziende.SelectedItems(0).Text & lstElencoAziende.Items(lstElencoAziende.SelectedIndices(0)).SubItems(3).Text & ".mdb")
                     Catch ex As Exception
                         Generic.RegistraErrore(rifCodAzienda, Me.Name, "cmdElimina_Click - Fase di backup", Err.Number, Err.Description)
+                        If IO.File.Exists(GetLocazioneDB() & "dbGarbetro" & lstElencoAziende.SelectedItems(0).Text & lstElencoAziende.Items(lstElencoAziende.SelectedIndices(0)).SubItems(3).Text & ".mdb") Then Throw ex
                     End Try
+                    ManageDB.Query_Execute(strQuery, "", True)
                     IO.File.Delete(GetLocazioneDB() & "dbGarbetro" & lstElencoAziende.SelectedItems(0).Text & lstElencoAziende.Items(lstElencoAziende.SelectedIndices(0)).SubItems(3).Text & ".mdb")
                     MessageBox.Show("Operazione effettuata correttamente", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Attesa("Aggiornamento elenco")

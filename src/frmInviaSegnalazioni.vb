@@ -174,14 +174,16 @@ Public Class frmInviaSegnalazioni
             ' FileMode.Create overwrites any earlier log with the same name.
             Dim FileStr As FileStream = File.Open(sXMLPath, FileMode.Create, FileAccess.ReadWrite, FileShare.ReadWrite)
 
-            ' WriteXml throws when the table has no name. The name also becomes the element
-            ' written for each row.
-            dtErr.TableName = "ERRORE"
-            dtErr.WriteXml(FileStr)
-
-            FileStr.Close()
-            FileStr.Dispose()
-            FileStr = Nothing
+            Try
+                ' WriteXml throws when the table has no name. The name also becomes the element
+                ' written for each row.
+                dtErr.TableName = "ERRORE"
+                dtErr.WriteXml(FileStr)
+            Finally
+                FileStr.Close()
+                FileStr.Dispose()
+                FileStr = Nothing
+            End Try
 
             Return sXMLPath
         Catch ex As Exception

@@ -545,7 +545,13 @@ Public Class frmPeriodo
                 strSql &= " WHERE CodAzienda='" & Replace(rifCodAzienda, "'", "''") & "'"
                 Query_Execute(strSql, "", True)
 
-                ' The new month becomes the current selection and is marked red by ResetMesi.
+                ' The new month becomes the current selection and is marked red by ResetMesi. The
+                ' year list is reloaded, since January may have started a new year, and the arrows
+                ' follow the new year's place in it.
+                Me.LoadAnni()
+                lblAnno.Tag = Array.IndexOf(iArrAnni, CStr(data.Year))
+                cmdAnnoSx.Enabled = lblAnno.Tag > 0
+                cmdAnnoDx.Enabled = lblAnno.Tag < UBound(iArrAnni)
                 lblAnno.Text = data.Year
                 rifUltimoMese = data.Month
                 rifUltimoAnno = data.Year

@@ -858,7 +858,6 @@ Public Class frmStampe
             stbHtml.Append("</tr>")
 
             stbHtml.Append("<tr><td><br /></td></tr>")
-            stbHtml.Append("</table></html>")
 
             Dim sTestoCodTrib As String = ""
             Dim sTestoCodTrib1 As String = ""
@@ -874,6 +873,8 @@ Public Class frmStampe
             stbHtml.Append("<tr>")
             stbHtml.Append("<td style='text-align: left; font-family: Arial; font-size: 12'>" & sTestoCodTrib1 & "</td>")
             stbHtml.Append("</tr>")
+            ' The notes are rows of the outer table, so it is closed only after them.
+            stbHtml.Append("</table></html>")
 
             ' carica il risultato nel browser per l'anteprima
             Me.WBAnteprima.DocumentText = stbHtml.ToString

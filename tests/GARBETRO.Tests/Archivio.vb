@@ -81,13 +81,14 @@ End Module
 
 ''' <summary>
 ''' Risponde da solo ai MessageBox mostrati mentre è attivo (Sì, altrimenti OK) e ne tiene i testi;
-''' annulla le finestre di scelta file.
+''' chiude le finestre di scelta file con RispostaFile (Annulla, se non detto altro).
 ''' </summary>
 Public Class Messaggi
     Implements IDisposable
 
     Public ReadOnly Testi As New List(Of String)
     Public Risposta As DialogResult = DialogResult.Yes
+    Public RispostaFile As DialogResult = DialogResult.Cancel
     Private WithEvents timer As New Timer With {.Interval = 50}
 
     Public Sub New()
@@ -96,8 +97,10 @@ Public Class Messaggi
 
     Private Sub timer_Tick(sender As Object, e As EventArgs) Handles timer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            ' Finestre di scelta file o cartella: annullate, il nome impostato prima resta.
-            If f.GetType().Name = "DialogForm" AndAlso f.Modal Then f.DialogResult = DialogResult.Cancel
+            ' Finestre di scelta file o cartella: il nome impostato prima resta, scelto (OK) o no.
+            If f.GetType().Name = "DialogForm" AndAlso f.Modal Then
+                If RispostaFile = DialogResult.OK Then f.AcceptButton.PerformClick() Else f.DialogResult = RispostaFile
+            End If
             If f.GetType().Name <> "MessageBoxForm" OrElse f.DialogResult <> DialogResult.None Then Continue For
             Testi.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
             Dim pulsanti As MessageBoxButtons = f.GetType().GetField("msgbox_buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)

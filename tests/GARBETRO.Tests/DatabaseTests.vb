@@ -290,6 +290,7 @@ Public Class DatabaseTests
 
             Dim frm As New frmElencoAziende
             frm.objOpenFile.FileName = sFile
+            m.RispostaFile = System.Windows.Forms.DialogResult.OK
             Archivio.Clicca(frm, "cmdAggiungi_Click")
             Assert.Equal({"Operazione effettuata correttamente"}, m.Testi)
             Dim reg As DataRow = Leggi("SELECT * FROM AZIENDE", "").Rows(0)
