@@ -98,12 +98,10 @@ Public Class RSAEncryption
     End Function
 
     '-----------------------Cripta dati binari, utilizzando RSA.-----------------------
-    Private Function EncryptBinary(ByVal objReader As Byte(), ByVal iBitsChiavi As Integer, Optional ByVal bBase64 As Boolean = True, Optional ByRef arByteResult() As Byte = Nothing) As String
+    Private Function EncryptBinary(ByVal bytesPlainTextData As Byte(), ByVal iBitsChiavi As Integer, Optional ByVal bBase64 As Boolean = True, Optional ByRef arByteResult() As Byte = Nothing) As String
         ' Same block scheme as EncryptString, but it always uses the key embedded in
         ' GETChiavePubblica. iBitsChiavi must match that key's modulus.
         Try
-            Dim bytesPlainTextData As Byte()
-
             'nello stream
             Dim strPublicKey As String = GETChiavePubblica()
 
@@ -111,8 +109,6 @@ Public Class RSAEncryption
             objRsa.FromXmlString(strPublicKey)
             Dim iKeySize As Integer = iBitsChiavi / 8
             Dim iMaxBlock As Integer
-
-            bytesPlainTextData = objReader
 
             iMaxBlock = iKeySize - 11
             Dim iTextLen As Integer = bytesPlainTextData.Length
@@ -193,11 +189,11 @@ Public Class RSAEncryption
 
             ' Trailing characters that do not fill a whole block are ignored. The text must be the
             ' bare concatenation of blocks, with no line breaks or filler characters in between.
-            Dim iFoor As Integer = CType(Fix(strCipherText.Length / iKeySize), Integer)
+            Dim iBlocchi As Integer = CType(Fix(strCipherText.Length / iKeySize), Integer)
 
             objListOfDecryptedBytes = New ArrayList()
             Dim iCounter As Integer
-            For iCounter = 0 To iFoor - 1
+            For iCounter = 0 To iBlocchi - 1
                 arByteDecryptedData = Convert.FromBase64String(strCipherText.Substring(iKeySize * iCounter, iKeySize))
                 objListOfDecryptedBytes.AddRange(objRsa.Decrypt(arByteDecryptedData, False))
             Next
@@ -228,11 +224,11 @@ Public Class RSAEncryption
                 iKeySize = Fix(iBitsChiavi / 8 / 3) * 4
             End If
 
-            Dim iFoor As Integer = CType(Fix(strCipherText.Length / iKeySize), Integer)
+            Dim iBlocchi As Integer = CType(Fix(strCipherText.Length / iKeySize), Integer)
 
             objListOfDecryptedBytes = New ArrayList()
             Dim iCounter As Integer
-            For iCounter = 0 To iFoor - 1
+            For iCounter = 0 To iBlocchi - 1
                 arByteDecryptedData = Convert.FromBase64String(strCipherText.Substring(iKeySize * iCounter, iKeySize))
                 objListOfDecryptedBytes.AddRange(objRsa.Decrypt(arByteDecryptedData, False))
             Next
@@ -248,19 +244,18 @@ Public Class RSAEncryption
         ' into one Base64 string. Other header lines, such as those of an encrypted PEM, are kept
         ' and make the Base64 decode fail.
         Try
-            Dim objReader As Integer
+            Dim iFile As Integer
             Dim sPem As String
             Dim objRow As String
             Dim arByte() As Byte
-            Dim objX509 As RSACryptoServiceProvider
 
-            objReader = FreeFile()
+            iFile = FreeFile()
             'apri il file 'pem'
-            FileOpen(objReader, sKeyFile, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+            FileOpen(iFile, sKeyFile, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
             'ripetizione fino alla fine del file
-            Do Until EOF(objReader)
+            Do Until EOF(iFile)
                 'leggine una riga
-                objRow = LineInput(objReader)
+                objRow = LineInput(iFile)
                 'se la riga non contiene la stringa '--BEGIN and/or --END' allora concatenala 
                 If InStr(UCase(objRow), "--BEGIN") = 0 And InStr(UCase(objRow), "--END") = 0 Then
                     ' sPem starts as Nothing. If every line holds --BEGIN or --END, it stays Nothing
@@ -269,13 +264,11 @@ Public Class RSAEncryption
                 End If
             Loop
             'si chiude i file ed eventualmente si libera le risorse
-            FileClose(objReader)
+            FileClose(iFile)
             'Converti dalla stringa base 64
             arByte = Convert.FromBase64String(sPem)
             'convert to PrivateKey
-            objX509 = DecodePrivateKey(arByte)
-
-            Return objX509
+            Return DecodePrivateKey(arByte)
 
         Catch eError As Exception
             Throw eError
@@ -512,9 +505,7 @@ Public Class RSAEncryption
             bTemp(1) = iHi
             bTemp(2) = &H0
             bTemp(3) = &H0
-            Dim arByteTemp() As Byte = bTemp
-
-            iCount = BitConverter.ToInt32(arByteTemp, 0)
+            iCount = BitConverter.ToInt32(bTemp, 0)
         Else
             iCount = CType(bTmp, Integer)
         End If
