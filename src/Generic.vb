@@ -598,11 +598,11 @@ Public Class Generic
                 s.SetLevel(6)
                 ' Removing the folder's own name leaves its parent, so entry names begin with the
                 ' zipped folder's name.
-                Dim i1 As String = path.Replace(New DirectoryInfo(path).Name, String.Empty)
-                If Right(i1, 4) = "\\\\" Then
-                    i1 = i1.Replace("\\\\", "\\")
+                Dim basepath As String = path.Replace(New DirectoryInfo(path).Name, String.Empty)
+                If Right(basepath, 4) = "\\\\" Then
+                    basepath = basepath.Replace("\\\\", "\\")
                 End If
-                AddToZip(path, s, crc, i1, recursive)
+                AddToZip(path, s, crc, basepath, recursive)
 
                 s.Finish()
                 s.Close()

@@ -272,14 +272,10 @@ Public Class ManageDB
         Dim MyCom As System.Data.OleDb.OleDbCommand
         Dim iRet As Integer
 
-        Dim sDB As String
-
         Try
 
             ' sDBPath is a full file path, not a name resolved against GetLocazioneDB().
-            sDB = sDBPath
-
-            MyConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Mode=Share Deny None;Data Source=" & sDB & ";Persist Security Info=True;Jet OLEDB:Database Password=<DB_PASSWORD>"
+            MyConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Mode=Share Deny None;Data Source=" & sDBPath & ";Persist Security Info=True;Jet OLEDB:Database Password=<DB_PASSWORD>"
 
             ' This is a single open with no retry. A locked file fails at once and is logged and
             ' rethrown.

@@ -47,8 +47,8 @@ Public Class frmInviaSegnalazioni
             sMDBFileName = GeneraMDBPeriodo(sPath)
 
             ' This must run after both files have been written into the working folder, or they
-            ' are missing from the zip. The path built at 216 must match the zip this call
-            ' produces.
+            ' are missing from the zip. The attachment path built below must match the zip this
+            ' call produces.
             ZipFolder(GetApplicationPath() & "Segnalazioni\" & sPath, GetApplicationPath() & "Segnalazioni\", sPath, False)
 
             Dim sArrayAttach(0) As String
@@ -221,7 +221,6 @@ Public Class frmInviaSegnalazioni
                 oMail.Attachments.Add(New Attachment(fs, sAttachments(i).Substring(sAttachments(i).LastIndexOf("\") + 1)))
             Next
 
-            Dim sBody As String = sTesto
             oMail.Subject = sOggetto
 
             Dim SmtpMail As New SmtpClient
@@ -238,7 +237,7 @@ Public Class frmInviaSegnalazioni
             Try
                 ' Encoding.Default is the machine's ANSI code page.
                 oMail.BodyEncoding = System.Text.Encoding.Default
-                oMail.Body = sBody
+                oMail.Body = sTesto
                 SmtpMail.Send(oMail)
             Catch ex As Exception
                 RegistraErrore(Main.rifCodAzienda, Me.Name, "InviaMail", Err.Number, Err.Description)

@@ -79,11 +79,8 @@ Public Class frmSelezionaDB
     Private Sub frmSelezionaDB_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.MdiParent = frmMDI
         Try
-            Dim temp As String
             ' Any failure reading the settings leaves the box empty instead of raising.
-            temp = GetLocazioneDB()
-            temp = temp & GetNomeDBregistro()
-            Me.txtDbRegistro.Text = temp
+            Me.txtDbRegistro.Text = GetLocazioneDB() & GetNomeDBregistro()
         Catch ex As Exception
             Me.txtDbRegistro.Text = ""
         End Try
