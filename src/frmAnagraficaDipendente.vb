@@ -162,7 +162,7 @@ Public Class frmAnagraficaDipendente
         End If
     End Sub
 
-    Private Sub txtLocalita_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtLocResidenza.KeyPress
+    Private Sub txtLocResidenza_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtLocResidenza.KeyPress
 
         e.KeyChar = IsValidInputChar(e.KeyChar)
         Call AbilitaCommand(True)

@@ -345,21 +345,21 @@ Public Class frmCompensi
         Return False
       End If
 
-      Dim objTab2 As New DataTable
+      Dim tMassimale As New DataTable
       ' Takes the payment year's ceiling, or the year before's when that year has no row yet.
       ' For example, a payment in 2022 with rows 2021 to 2023 uses the 2022 ceiling.
       s = "SELECT vMax FROM TabWMax WHERE Anno_Rif >= " & CInt(cbbAnnoPagamento.SelectedItem) - 1
       s += " AND Anno_Rif <= " & CInt(cbbAnnoPagamento.SelectedItem)
       s += " order by Anno_Rif desc"
 
-      ManageDB.Query_Select(s, rifCodAzienda, objTab2)
+      ManageDB.Query_Select(s, rifCodAzienda, tMassimale)
 
-      If objTab2.Rows.Count = 0 Then
+      If tMassimale.Rows.Count = 0 Then
         MessageBox.Show("Massimale annuo non trovato.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Return False
       End If
 
-      If CDbl(txtImponibile.Text) > objTab2.Rows(0)("vMax") Then
+      If CDbl(txtImponibile.Text) > tMassimale.Rows(0)("vMax") Then
         MessageBox.Show("Imponibile maggiore del massimale annuo.", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Return False
       End If

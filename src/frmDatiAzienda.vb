@@ -170,10 +170,10 @@ Public Class frmDatiAzienda
                 txtAnno.Focus()
                 Return False
             Else
-                Dim sum As String = "00" & txtMese.Text
+                Dim sMese As String = "00" & txtMese.Text
                 ' Year and month are joined into a YYYYMM number. For example, 2011 and 12 give
                 ' 201112, which is rejected, while 2012 and 1 give 201201, which passes.
-                If CLng(RTrim(txtAnno.Text) & rPad(sum, 2)) < 201201 Then
+                If CLng(RTrim(txtAnno.Text) & rPad(sMese, 2)) < 201201 Then
                     MessageBox.Show("Non è ammesso riferirsi a periodi precedenti Gennaio 2012", "GARBETRO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     txtAnno.Focus()
                     Return False

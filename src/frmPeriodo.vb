@@ -358,13 +358,13 @@ Public Class frmPeriodo
             Me.MdiParent.Text = Me.MdiParent.Tag & "    periodo: " & rifUltimoMese.PadLeft(2, "0") & "/" & rifUltimoAnno
 
             'ABILITA FUNZIONI GS PER AZIENDA APERTA
-            Dim vMenuStriptem As ToolStripMenuItem = Me.MdiParent.MainMenuStrip.Items("UtilityToolStripMenuItem")
+            Dim vMenuStripItem As ToolStripMenuItem = Me.MdiParent.MainMenuStrip.Items("UtilityToolStripMenuItem")
 
             ' These keys must match the item names in the MDI parent's Utility menu, or the lookup
             ' fails.
-            vMenuStriptem.DropDownItems("RicalcoloConToolStripMenuItem").Enabled = True
-            vMenuStriptem.DropDownItems("AggiornaTabelleToolStripMenuItem").Enabled = True
-            vMenuStriptem.DropDownItems("SpostaNominativiToolStripMenuItem").Enabled = True
+            vMenuStripItem.DropDownItems("RicalcoloConToolStripMenuItem").Enabled = True
+            vMenuStripItem.DropDownItems("AggiornaTabelleToolStripMenuItem").Enabled = True
+            vMenuStripItem.DropDownItems("SpostaNominativiToolStripMenuItem").Enabled = True
 
             ' frmMain is shown again only after this dialog has closed.
             frmMain.Close()

@@ -233,7 +233,7 @@ Public Class frmQuadriRedazionali
 
     Private Sub ApriCompensi()
         Dim lCodDip As Long
-        Dim lCodAnno As Long
+        Dim lIDCompenso As Long
         Dim lIDComp As Long
         Try
 
@@ -267,12 +267,11 @@ Public Class frmQuadriRedazionali
                     End If
                 End If
             ElseIf trvDipendenti.SelectedNode.Level = 1 Then
-                ' The key of a level-1 node is "C_" plus ID_Compenso, so lCodAnno holds a pay
-                ' entry ID.
-                lCodAnno = trvDipendenti.SelectedNode.Name.Substring(2)
+                ' The key of a level-1 node is "C_" plus ID_Compenso.
+                lIDCompenso = trvDipendenti.SelectedNode.Name.Substring(2)
                 lCodDip = trvDipendenti.SelectedNode.Parent.Name.Substring(2)
                 Call frmAnagraficaDipendente.Close()
-                Call frmCompensi.ShowForm(lCodDip, lCodAnno)
+                Call frmCompensi.ShowForm(lCodDip, lIDCompenso)
             End If
         Catch ex As Exception
             Call RegistraErrore(rifCodAzienda, Me.Name, "ApriCompensi", Err.Number, Err.Description)

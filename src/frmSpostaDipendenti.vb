@@ -428,13 +428,13 @@ Public Class frmSpostaDipendenti
 
                                 If Not dipGiaPresente Then
 
-                                    Dim sqlGrp As String
-                                    Dim sqlrif As String
+                                    Dim sqlSorgente As String
+                                    Dim sqlDestinazione As String
 
-                                    sqlGrp = "select * from dipendenti where id_dipendente=" & .Tag
-                                    sqlrif = "select * from dipendenti"
+                                    sqlSorgente = "select * from dipendenti where id_dipendente=" & .Tag
+                                    sqlDestinazione = "select * from dipendenti"
 
-                                    Call ManageDB.CopyData(conGrp, conRIF, sqlGrp, sqlrif)
+                                    Call ManageDB.CopyData(conGrp, conRIF, sqlSorgente, sqlDestinazione)
 
                                     sSQL = "select ID_Dipendente from Dipendenti where cod_fiscale='" & Replace(CF, "'", "''") & "'"
 
@@ -451,31 +451,31 @@ Public Class frmSpostaDipendenti
 
                                     If DipAttivo = True Then
 
-                                        sqlGrp = " SELECT "
-                                        sqlGrp = sqlGrp & IDDip & " as ID_Dipendente, "
-                                        sqlGrp = sqlGrp & lblPeriodoDestinazione.Tag & " as ID_Periodo, 1 as riga, "
-                                        sqlGrp = sqlGrp & " Cod_Qualifica, "
-                                        sqlGrp = sqlGrp & " flAssicurato, Cod_ARP, " & AnnoDest & " as Anno_Comp, " & MeseDest & " as Mese_Comp "
-                                        sqlGrp = sqlGrp & " FROM WCOMP "
-                                        sqlGrp = sqlGrp & " WHERE WCOMP.ID_Periodo = " & rifIDPeriodo
-                                        sqlGrp = sqlGrp & " AND WCOMP.ID_Dipendente = " & .Tag
-                                        sqlGrp = sqlGrp & " AND WCOMP.Riga = 1 "
+                                        sqlSorgente = " SELECT "
+                                        sqlSorgente = sqlSorgente & IDDip & " as ID_Dipendente, "
+                                        sqlSorgente = sqlSorgente & lblPeriodoDestinazione.Tag & " as ID_Periodo, 1 as riga, "
+                                        sqlSorgente = sqlSorgente & " Cod_Qualifica, "
+                                        sqlSorgente = sqlSorgente & " flAssicurato, Cod_ARP, " & AnnoDest & " as Anno_Comp, " & MeseDest & " as Mese_Comp "
+                                        sqlSorgente = sqlSorgente & " FROM WCOMP "
+                                        sqlSorgente = sqlSorgente & " WHERE WCOMP.ID_Periodo = " & rifIDPeriodo
+                                        sqlSorgente = sqlSorgente & " AND WCOMP.ID_Dipendente = " & .Tag
+                                        sqlSorgente = sqlSorgente & " AND WCOMP.Riga = 1 "
 
-                                        sqlrif = "SELECT id_Dipendente, ID_Periodo, Riga, Cod_Qualifica, "
-                                        sqlrif = sqlrif & " flAssicurato, Cod_ARP, Anno_Comp, Mese_Comp "
-                                        sqlrif = sqlrif & " FROM WCOMP "
+                                        sqlDestinazione = "SELECT id_Dipendente, ID_Periodo, Riga, Cod_Qualifica, "
+                                        sqlDestinazione = sqlDestinazione & " flAssicurato, Cod_ARP, Anno_Comp, Mese_Comp "
+                                        sqlDestinazione = sqlDestinazione & " FROM WCOMP "
                                       
-                                        Call ManageDB.CopyData(conGrp, conRIF, sqlGrp, sqlrif)
+                                        Call ManageDB.CopyData(conGrp, conRIF, sqlSorgente, sqlDestinazione)
 
-                                        sqlGrp = "select " & IDDip & " as ID_Dipendente, "
-                                        sqlGrp = sqlGrp & lblPeriodoDestinazione.Tag & " as ID_Periodo, "
-                                        sqlGrp = sqlGrp & " attivo, nuovo, modificato, cessato "
-                                        sqlGrp = sqlGrp & " from storico_dip where id_dipendente=" & .Tag
-                                        sqlGrp = sqlGrp & " and id_periodo=" & rifIDPeriodo
+                                        sqlSorgente = "select " & IDDip & " as ID_Dipendente, "
+                                        sqlSorgente = sqlSorgente & lblPeriodoDestinazione.Tag & " as ID_Periodo, "
+                                        sqlSorgente = sqlSorgente & " attivo, nuovo, modificato, cessato "
+                                        sqlSorgente = sqlSorgente & " from storico_dip where id_dipendente=" & .Tag
+                                        sqlSorgente = sqlSorgente & " and id_periodo=" & rifIDPeriodo
                                       
-                                        sqlrif = "select * from storico_dip "
+                                        sqlDestinazione = "select * from storico_dip "
 
-                                        Call ManageDB.CopyData(conGrp, conRIF, sqlGrp, sqlrif)
+                                        Call ManageDB.CopyData(conGrp, conRIF, sqlSorgente, sqlDestinazione)
 
                                         If chkDisattivaContratto.Checked Then
 
@@ -524,14 +524,14 @@ Public Class frmSpostaDipendenti
                                             ' Inactive employees get only their status row in the
                                             ' destination. No pay line is copied and the source
                                             ' contract is left as it is.
-                                            sqlGrp = "select " & IDDip & " as ID_Dipendente, "
-                                            sqlGrp = sqlGrp & lblPeriodoDestinazione.Tag & " as ID_Periodo, "
-                                            sqlGrp = sqlGrp & " attivo, nuovo, modificato, cessato "
-                                            sqlGrp = sqlGrp & " from storico_dip where id_dipendente=" & .Tag
-                                            sqlGrp = sqlGrp & " and id_periodo=" & rifIDPeriodo
-                                            sqlrif = "select * from storico_dip "
+                                            sqlSorgente = "select " & IDDip & " as ID_Dipendente, "
+                                            sqlSorgente = sqlSorgente & lblPeriodoDestinazione.Tag & " as ID_Periodo, "
+                                            sqlSorgente = sqlSorgente & " attivo, nuovo, modificato, cessato "
+                                            sqlSorgente = sqlSorgente & " from storico_dip where id_dipendente=" & .Tag
+                                            sqlSorgente = sqlSorgente & " and id_periodo=" & rifIDPeriodo
+                                            sqlDestinazione = "select * from storico_dip "
 
-                                            Call ManageDB.CopyData(conGrp, conRIF, sqlGrp, sqlrif)
+                                            Call ManageDB.CopyData(conGrp, conRIF, sqlSorgente, sqlDestinazione)
 
                                         End If
 
