@@ -132,7 +132,7 @@ Public Class frmTotaliStampe
         Dim i, nMesiRiferimento As Integer
         Dim somma As Double = 0
         Dim dataCorrente As Date
-        Dim rifA As New Date
+        Dim dataPeriodo As New Date
 
         Try
 
@@ -183,12 +183,12 @@ Public Class frmTotaliStampe
                     dataCorrente = "01/" & rifUltimoMese.PadLeft(2, "0") & "/" & rifUltimoAnno
                     ' Both dates are built from "01/MM/YYYY" text, which the implicit conversion
                     ' and CDate read with the current culture, so a day-first culture is assumed.
-                    rifA = "01/" & Microsoft.VisualBasic.Left(dt.Rows(i).Item("Periodo"), 2) & "/" & Microsoft.VisualBasic.Right(dt.Rows(i).Item("Periodo"), 4)
+                    dataPeriodo = "01/" & Microsoft.VisualBasic.Left(dt.Rows(i).Item("Periodo"), 2) & "/" & Microsoft.VisualBasic.Right(dt.Rows(i).Item("Periodo"), 4)
                     ' This is the month distance from the pay month to the declaration month. Pay
                     ' month 3 and declaration month 5 of the same year give 2, so E002; month 4
                     ' gives 1, so E001. A pay month after the declaration month gives a negative
                     ' value and also E001.
-                    nMesiRiferimento = DateDiff(DateInterval.Month, CDate("1/" & rifA.Month & "/" & rifA.Year), CDate("1/" & dataCorrente.Month & "/" & dataCorrente.Year))
+                    nMesiRiferimento = DateDiff(DateInterval.Month, CDate("1/" & dataPeriodo.Month & "/" & dataPeriodo.Year), CDate("1/" & dataCorrente.Month & "/" & dataCorrente.Year))
 
                     If nMesiRiferimento > 1 Then
                         'Versamento contributi pregressi 
@@ -541,7 +541,7 @@ Public Class frmTotaliStampe
         Dim result As String
         Dim FileVersati As String
         Dim RSA As RSAEncryption
-        Dim Cartella, Estensione As String
+        Dim Cartella As String
 
         Try
             Call Attesa("Preparazione conteggi totali")
@@ -626,7 +626,6 @@ Public Class frmTotaliStampe
 
                     Cartella = rifFileExport
                     Cartella = Cartella.Substring(0, Cartella.LastIndexOf("\")) & "\"
-                    Estensione = FileVersati
 
                     RSA = New RSAEncryption
                     ' The header line is added at 170 characters, the same length as every line
@@ -639,7 +638,7 @@ Public Class frmTotaliStampe
 
                     ' FileSystem.RenameFile takes a bare name and fails if that name already
                     ' exists in the folder. The failure lands in the Crypt RSA Catch.
-                    Microsoft.VisualBasic.FileIO.FileSystem.RenameFile(result, Estensione & ".dmi")
+                    Microsoft.VisualBasic.FileIO.FileSystem.RenameFile(result, FileVersati & ".dmi")
 
                     ' Cleanup errors are only logged; the success message still shows.
                     Try
@@ -751,12 +750,12 @@ Public Class frmTotaliStampe
             Application.DoEvents()
 
             Dim nPeriodo, giro As Integer
-            Dim idCompenso As Long
+            Dim rigaPrec As Long
             Dim sStringaRecord, sDittaRigaD1 As String
             Dim ditte As Integer
             Dim Codice As String
             Dim FlagNuovoMese As String
-            Dim nMesiPiuUno As String
+            Dim periodoComp As String
 
             Dim mese As String
 
@@ -767,7 +766,7 @@ Public Class frmTotaliStampe
             Dim valDich As String = ""
             Dim titolo As Double = 0
             Dim somma As Double = 0
-            idCompenso = 0
+            rigaPrec = 0
             Dim vPeriodo As String = "  "
 
             Dim dTable As New DataTable
@@ -812,7 +811,7 @@ Public Class frmTotaliStampe
                 valDich = ""
                 titolo = 0
                 somma = 0
-                idCompenso = 0
+                rigaPrec = 0
                 Dim dtImp As New DataTable
 
                 sSQL = "SELECT flImportGS from STORICO_AZ where id_Periodo = " & rifIDPeriodo
@@ -883,7 +882,7 @@ Public Class frmTotaliStampe
 
                 ManageDB.Query_Select(sSQL, rifCodAzienda, dt)
 
-                Dim rigaMesi, dataNascita, rigaa As String
+                Dim anno, dataNascita, rigaa As String
 
                 For j As Integer = 0 To dt.Rows.Count - 1
 
@@ -892,14 +891,14 @@ Public Class frmTotaliStampe
 
                     Codice = dt.Rows(j)("Cod_fiscale")
                     rigaa = "00000"
-                    rigaMesi = Microsoft.VisualBasic.Right(dt.Rows(j)("Periodo"), 4)
+                    anno = Microsoft.VisualBasic.Right(dt.Rows(j)("Periodo"), 4)
                     mese = Microsoft.VisualBasic.Left(CStr(dt.Rows(j)("Periodo")), 2)
 
                     ' 201 and 202 are written on the first row of each fiscal code. This relies on
                     ' the ORDER BY keeping a nurse's rows together.
                     If Codice <> valDich Then
                         valDich = Codice
-                        idCompenso = 0
+                        rigaPrec = 0
                         ' Data_nascita is read as "dd/mm/yyyy" text and rearranged to yyyymmdd.
                         ' Null becomes eight zeros.
                         If dt.Rows(j).IsNull("Data_nascita") Then
@@ -955,11 +954,11 @@ Public Class frmTotaliStampe
 
                     ' A compensation split over several months rows shares the same riga, so only
                     ' its first row writes the 3xx record, while every row writes its own 4xx
-                    ' record. idCompenso is reset for each new nurse, so that nurse's riga 1 is
+                    ' record. rigaPrec is reset for each new nurse, so that nurse's riga 1 is
                     ' not skipped.
-                    If dt.Rows(j)("riga") <> idCompenso Then
+                    If dt.Rows(j)("riga") <> rigaPrec Then
 
-                        idCompenso = dt.Rows(j)("riga")
+                        rigaPrec = dt.Rows(j)("riga")
                         ' The record type is "3" plus the two-digit riga, e.g. riga 2 gives "302".
                         sStringaRecord = "3" & zPad(dt.Rows(j)("riga"), 2) & Codice & rigaa & Microsoft.VisualBasic.Right(dt.Rows(j)("Periodo"), 4) & Microsoft.VisualBasic.Left(dt.Rows(j)("Periodo"), 2)
                         ' Amounts are written in hundredths: 123.45 becomes 12345 before
@@ -1014,12 +1013,12 @@ Public Class frmTotaliStampe
                 ' of WRDip rows with a positive amount and RigaMesi = 1, then a 12-digit amount in
                 ' hundredths. 3 + 3 × (9 + 12) + 75 spaces gives 141.
                 sDittaRigaD1 = "901"
-                nMesiPiuUno = CStr(Microsoft.VisualBasic.Right(CStr("00" & dTable.Rows(tabNumber)("Mese_comp")), 2) & "/" & dTable.Rows(tabNumber)("Anno_comp"))
+                periodoComp = CStr(Microsoft.VisualBasic.Right(CStr("00" & dTable.Rows(tabNumber)("Mese_comp")), 2) & "/" & dTable.Rows(tabNumber)("Anno_comp"))
 
 
                 sSQL = "SELECT DISTINCTROW WRDip.Cod_fiscale "
                 sSQL &= "From WRDip "
-                sSQL &= "WHERE WRDip.vALASS_D + WRDip.vALASS_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & nMesiPiuUno & "';"
+                sSQL &= "WHERE WRDip.vALASS_D + WRDip.vALASS_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & periodoComp & "';"
                 ManageDB.Query_Select(sSQL, rifCodAzienda, dtDitta)
 
                 ditte = dtDitta.Rows.Count
@@ -1028,7 +1027,7 @@ Public Class frmTotaliStampe
                 dtDitta.Clear()
                 sSQL = "SELECT Sum(WRDip.vALASS_D + WRDip.vALASS_A)AS Somma "
                 sSQL &= "From WRDip "
-                sSQL &= "WHERE WRDip.vALASS_D + WRDip.vALASS_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & nMesiPiuUno & "';"
+                sSQL &= "WHERE WRDip.vALASS_D + WRDip.vALASS_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & periodoComp & "';"
 
                 ManageDB.Query_Select(sSQL, rifCodAzienda, dtDitta)
 
@@ -1047,7 +1046,7 @@ Public Class frmTotaliStampe
                 'ASS/PENS NON OCCASIONALE 
                 sSQL = "SELECT DISTINCTROW WRDip.Cod_fiscale "
                 sSQL &= "From WRDip "
-                sSQL &= "WHERE WRDip.vALNAS_D + WRDip.vALNAS_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & nMesiPiuUno & "';"
+                sSQL &= "WHERE WRDip.vALNAS_D + WRDip.vALNAS_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & periodoComp & "';"
                 ManageDB.Query_Select(sSQL, rifCodAzienda, dtDitta)
 
                 ditte = dtDitta.Rows.Count
@@ -1056,7 +1055,7 @@ Public Class frmTotaliStampe
                 dtDitta.Clear()
                 sSQL = "SELECT Sum(WRDip.vALNAS_D + WRDip.vALNAS_A)AS Somma "
                 sSQL &= "From WRDip "
-                sSQL &= "WHERE WRDip.vALNAS_D + WRDip.vALNAS_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & nMesiPiuUno & "';"
+                sSQL &= "WHERE WRDip.vALNAS_D + WRDip.vALNAS_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & periodoComp & "';"
 
                 ManageDB.Query_Select(sSQL, rifCodAzienda, dtDitta)
 
@@ -1072,7 +1071,7 @@ Public Class frmTotaliStampe
                 'IVS 
                 sSQL = "SELECT DISTINCTROW WRDip.Cod_fiscale "
                 sSQL &= "From WRDip "
-                sSQL &= "WHERE WRDip.vALAGG_D + WRDip.vALAGG_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & nMesiPiuUno & "';"
+                sSQL &= "WHERE WRDip.vALAGG_D + WRDip.vALAGG_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & periodoComp & "';"
 
                 ManageDB.Query_Select(sSQL, rifCodAzienda, dtDitta)
                 ditte = dtDitta.Rows.Count
@@ -1082,7 +1081,7 @@ Public Class frmTotaliStampe
 
                 sSQL = "SELECT Sum(WRDip.vALAGG_D+WRDip.vALAGG_A) AS Somma "
                 sSQL &= "From WRDip "
-                sSQL &= "WHERE WRDip.vALAGG_D + WRDip.vALAGG_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & nMesiPiuUno & "';"
+                sSQL &= "WHERE WRDip.vALAGG_D + WRDip.vALAGG_A > 0 AND WRDip.RigaMesi = 1 AND WRDip.Periodo= '" & periodoComp & "';"
 
                 ManageDB.Query_Select(sSQL, rifCodAzienda, dtDitta)
 
@@ -1096,7 +1095,7 @@ Public Class frmTotaliStampe
 
                 sDittaRigaD1 &= Space(75)
 
-                If Not Scrivi(sDittaRigaD1, CInt(Microsoft.VisualBasic.Right(nMesiPiuUno, 4)), CInt(Microsoft.VisualBasic.Left(nMesiPiuUno, 2)), vPeriodo, "GS", giro) Then Exit Try
+                If Not Scrivi(sDittaRigaD1, CInt(Microsoft.VisualBasic.Right(periodoComp, 4)), CInt(Microsoft.VisualBasic.Left(periodoComp, 2)), vPeriodo, "GS", giro) Then Exit Try
 
 
                 'RIGHE DITTA
@@ -1128,7 +1127,7 @@ Public Class frmTotaliStampe
         Dim riga As Integer
         Dim c1, c2 As DataTable
         Dim chiave, nominativo, valDich, periodo As String
-        Dim tAliqASsp, Imponibile, Compenso, tAliqASsp_A, tAliqAlias_d, tAliqAlias_a, tAliqASnp, tAliqASnp_A As Double
+        Dim tAliqASsp, Imponibile, Compenso, tAliqASsp_A, tAliqAgg_d, tAliqAgg_a, tAliqASnp, tAliqASnp_A As Double
         Dim assicurato As Integer
         Dim dic12Gennaio As Integer
         Dim nMesi As String
@@ -1182,8 +1181,8 @@ Public Class frmTotaliStampe
             riga = 0
             nominativo = ""
 
-            tAliqAlias_d = 0
-            tAliqAlias_a = 0
+            tAliqAgg_d = 0
+            tAliqAgg_a = 0
             tAliqASsp = 0
             tAliqASsp_A = 0
             tAliqASnp = 0
@@ -1218,8 +1217,8 @@ Public Class frmTotaliStampe
                 riga = 0
                 nominativo = ""
 
-                tAliqAlias_d = 0
-                tAliqAlias_a = 0
+                tAliqAgg_d = 0
+                tAliqAgg_a = 0
                 tAliqASsp = 0
                 tAliqASsp_A = 0
                 tAliqASnp = 0
@@ -1277,8 +1276,8 @@ Public Class frmTotaliStampe
                             tAliqASsp = CDbl(c1.Rows(k).Item("CntDIP"))
                             tAliqASsp_A = CDbl(c1.Rows(k).Item("CntAZI"))
                         Case "ALAGG"
-                            tAliqAlias_d = CDbl(c1.Rows(k).Item("CntDIP"))
-                            tAliqAlias_a = CDbl(c1.Rows(k).Item("CntAZI"))
+                            tAliqAgg_d = CDbl(c1.Rows(k).Item("CntDIP"))
+                            tAliqAgg_a = CDbl(c1.Rows(k).Item("CntAZI"))
                         Case "ALNAS"
                             tAliqASnp = CDbl(c1.Rows(k).Item("CntDIP"))
                             tAliqASnp_A = CDbl(c1.Rows(k).Item("CntAZI"))
@@ -1359,10 +1358,10 @@ Public Class frmTotaliStampe
                         sSQL &= riga & ", '"
                         sSQL &= periodo & "', "
                         sSQL &= Generic.Virgola(tAliqASsp) & ", "
-                        sSQL &= Generic.Virgola(tAliqAlias_d) & ", "
+                        sSQL &= Generic.Virgola(tAliqAgg_d) & ", "
                         sSQL &= Generic.Virgola(tAliqASnp) & ", "
                         sSQL &= Generic.Virgola(tAliqASsp_A) & ", "
-                        sSQL &= Generic.Virgola(tAliqAlias_a) & ", "
+                        sSQL &= Generic.Virgola(tAliqAgg_a) & ", "
                         sSQL &= Generic.Virgola(tAliqASnp_A) & ", "
                         sSQL &= Generic.Virgola(Compenso) & ", "
                         sSQL &= Generic.Virgola(Imponibile) & ", "
@@ -1424,10 +1423,10 @@ Public Class frmTotaliStampe
                         sSQL &= riga & ", '"
                         sSQL &= periodo & "', "
                         sSQL &= Generic.Virgola(tAliqASsp) & ", "
-                        sSQL &= Generic.Virgola(tAliqAlias_d) & ", "
+                        sSQL &= Generic.Virgola(tAliqAgg_d) & ", "
                         sSQL &= Generic.Virgola(tAliqASnp) & ", "
                         sSQL &= Generic.Virgola(tAliqASsp_A) & ", "
-                        sSQL &= Generic.Virgola(tAliqAlias_a) & ", "
+                        sSQL &= Generic.Virgola(tAliqAgg_a) & ", "
                         sSQL &= Generic.Virgola(tAliqASnp_A) & ", "
                         sSQL &= Generic.Virgola(Compenso) & ", "
                         sSQL &= Generic.Virgola(Imponibile) & ", "
